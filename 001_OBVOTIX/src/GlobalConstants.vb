@@ -66,4 +66,11 @@ Module GlobalConstants
         jmOrigCopy = 8
     End Enum
     Public CopyQueueData() As String
+    'appeal document detail types
+    Public Enum EAppealDocType
+        AppealDetail
+        HearingDetail
+        PetitionDetail
+        AgreementDetail
+    End Enum
 End Module

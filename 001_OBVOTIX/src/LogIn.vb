@@ -24,7 +24,7 @@ Module LogIn
 
                     ' Only when the registry marks this as a local user is the login form offered,
                     ' and then only one retry is made.
-                    If CBool(GetSetting(GALImagingPath, "Config", "IsLocalUser", "False")) Then
+                    If CBool(GetSetting(ImagingFunctions.GALImagingPath, "Config", "IsLocalUser", "False")) Then
 
                         If Not SuppressMessage Then
                             MsgBox("Invalid Imaging login. Try again.")
@@ -45,7 +45,7 @@ Module LogIn
                     ' available.
                     If CheckLicense Then
                         If HasLicense(AS400DB, prmUserID, l_Password) Then
-                            UpdateConfigSettings(True)
+                            ImagingFunctions.UpdateConfigSettings(True)
                             l_LogInOk = True
                         End If
                     Else
@@ -53,7 +53,7 @@ Module LogIn
                         Dim SubprogramGroup As String = ""
 
                         If FolderFunctions.IsProgramAvailable(ProgramGroup, SubprogramGroup) Then
-                            UpdateConfigSettings(True)
+                            ImagingFunctions.UpdateConfigSettings(True)
                         End If
 
                         l_LogInOk = True

@@ -151,7 +151,7 @@ Friend Class frmSystemConfig
 
     Private Sub btnOpenRepository_Click(sender As System.Object, e As System.EventArgs) Handles btnOpenDefault.Click
 
-        txtDefaultPath.Text = Imaging.FolderFunctions.BrowseForFolder("C\", Me, "PCJIMS Imaging Repository Path")
+        txtDefaultPath.Text = FolderFunctions.BrowseForFolder("C\", Me, "PCJIMS Imaging Repository Path")
         btnSave.Enabled = True
 
 
@@ -159,7 +159,7 @@ Friend Class frmSystemConfig
 
     Private Sub btnOpenRepositoryPath_Click(sender As System.Object, e As System.EventArgs) Handles btnOpenRepositoryPath.Click
 
-        txtRepositoryPath.Text = Imaging.FolderFunctions.BrowseForFolder("C\", Me, "PCJIMS Imaging Repository Path")
+        txtRepositoryPath.Text = FolderFunctions.BrowseForFolder("C\", Me, "PCJIMS Imaging Repository Path")
         btnSave.Enabled = True
 
     End Sub
