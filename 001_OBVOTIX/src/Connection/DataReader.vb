@@ -44,6 +44,10 @@ Namespace Connection
                 Using l_Reader As OdbcDataReader = l_Command.ExecuteReader()
                     If l_Reader.FieldCount > 0 Then m_Rows.Load(l_Reader)
                 End Using
+                ' The AS/400 names its columns in upper case.
+                For Each l_Column As DataColumn In m_Rows.Columns
+                    l_Column.ColumnName = l_Column.ColumnName.ToUpper
+                Next
             End Using
         End Sub
 

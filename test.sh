@@ -1,0 +1,15 @@
+#!/usr/bin/env bash
+# Installs what the build and the tests need (Debian packages), sets up and starts the database
+# stand-in, builds both programs and runs all tests under Mono in a virtual X display.
+set -euo pipefail
+cd "$(dirname "$0")"
+PACKAGES="mono-complete xvfb xauth postgresql odbc-postgresql unixodbc poppler-utils"
+if ! dpkg -s $PACKAGES >/dev/null 2>&1; then
+  apt-get update -q
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -q $PACKAGES
+fi
+bash 001_OBVOTIX/db/setup.sh
+dotnet build tests/Tests.vbproj -nologo -v q
+export MONO_IOMAP=all
+RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$RUNNER/xunit.console.exe" tests/bin/Debug/net48/Tests.dll -noappdomain -parallel none -xml /tmp/obvotix-tests.xml "$@"
