@@ -1,0 +1,4 @@
+''' <summary>Label showing a data value.</summary>
+Public Class OBVOTIXDataLabel
+    Inherits Label
+End Class

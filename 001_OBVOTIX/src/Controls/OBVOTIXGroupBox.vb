@@ -1,0 +1,3 @@
+Public Class OBVOTIXGroupBox
+    Inherits GroupBox
+End Class

@@ -1,0 +1,3 @@
+Public Class OBVOTIXProgressBar
+    Inherits ProgressBar
+End Class
