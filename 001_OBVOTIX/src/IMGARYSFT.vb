@@ -6,7 +6,7 @@ Imports OBVOTIX.Connection
 ''' Court settings read once from GALCRT.ARYSFT in New. The setters change only this object and
 ''' nothing writes them back.
 ''' </summary>
-Friend Class IMGARYSFT
+Public Class IMGARYSFT
 
     Private propCountyName As String
     Private propCircuit As Integer

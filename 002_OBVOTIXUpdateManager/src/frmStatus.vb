@@ -134,7 +134,7 @@ Public Class frmStatus
     End Sub
 
     Private Function IsCountyListedInFile(Filename As String) As Boolean
-        Dim CountyName As String = ARYSFT.CountyName.ToUpper
+        Dim CountyName As String = New IMGARYSFT().CountyName.ToUpper
         Dim DownloadedList As String = Path.Combine(Globals.TempPath, Filename)
 
         If DL.DownloadAsText(Globals.MainUpdateURL & Filename, DownloadedList) Then
