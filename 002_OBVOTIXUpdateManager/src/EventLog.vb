@@ -25,7 +25,7 @@ Public Class EventLog
             End Using
             Add("Log sent.")
         Catch ex As Exception
-            Add("Could not send the log:  " & ex.Message)
+            Add("Could not send the log:  " & ex.GetBaseException().Message)
         End Try
     End Sub
 

@@ -7,6 +7,7 @@ Public Class UpdateLog
     Private ReadOnly l_Warnings As New List(Of String)
     Private ReadOnly l_UnregisterFailed As New List(Of String)
     Private ReadOnly l_RegisterFailed As New List(Of String)
+    Private ReadOnly l_Started As Date = Now
 
     Public Sub AddWarning(prmText As String)
         l_Warnings.Add(prmText)
@@ -26,7 +27,7 @@ Public Class UpdateLog
 
     ''' <summary>The log as lines separated by vbCrLf, one heading per kind of entry.</summary>
     Public Overrides Function ToString() As String
-        Dim l_Lines As New List(Of String) From {Globals.AppProductName & " update, " & Now.ToString()}
+        Dim l_Lines As New List(Of String) From {Globals.AppProductName & " update, " & l_Started.ToString()}
         For Each l_Section In {Tuple.Create("Updated files:", l_Updated), Tuple.Create("Warnings:", l_Warnings),
                                Tuple.Create("Could not unregister:", l_UnregisterFailed), Tuple.Create("Could not register:", l_RegisterFailed)}
             If l_Section.Item2.Count > 0 Then
