@@ -1,0 +1,34 @@
+''' <summary>
+''' Signing in to OBVOTIX Imaging (LogIn.LogIntoImaging and the main window that calls it).
+''' </summary>
+Public Class LogInTests
+
+    <Fact>
+    Public Sub NoPasswordFromTheSuiteStopsWithAMessage()
+        File.Delete(Path.Combine(InterProcessServer.StorePath, "NOPASS"))
+        Using l_Answerer As New Answerer()
+            Assert.False(LogIn.LogIntoImaging(Nothing, "NOPASS", False))
+            Assert.Equal({"There was a problem retrieving login credentials for Imaging."}, l_Answerer.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordIsRefused()
+        TestDatabase.SignIn("WRONGPW", "CIRCUIT CLERK")
+        TestDatabase.SetPassword("WRONGPW", "not the password")
+        Assert.False(LogIn.LogIntoImaging(Nothing, "WRONGPW", False, True))
+    End Sub
+
+    <Fact>
+    Public Sub TheLicenceServerRefusesAndTheMainWindowCloses()
+        TestDatabase.SignIn(Environment.UserName, "CIRCUIT CLERK")
+        Using l_Answerer As New Answerer(), l_Main As New frmMain()
+            l_Main.Show()
+            Application.DoEvents()
+            Assert.True(l_Main.IsDisposed OrElse Not l_Main.Visible)
+            Assert.Null(l_Main.CurrentUser)
+            Assert.Equal({"No licence is available for OBVOTIX Imaging.exe."}, l_Answerer.Messages)
+        End Using
+    End Sub
+
+End Class
