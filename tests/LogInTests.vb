@@ -20,6 +20,18 @@ Public Class LogInTests
     End Sub
 
     <Fact>
+    Public Sub WithoutTheLicenceCheckTheConfigurationIsWrittenOnlyWithImagingAccess()
+        TestDatabase.SignIn("ACCESS", "CIRCUIT CLERK")
+        File.Delete(FileHandling.GetConfigFilePath())
+        Registry.SaveGALSetting("Program Options", "", "IMGAccess", "N")
+        Assert.True(LogIn.LogIntoImaging(Nothing, "ACCESS", False, True))
+        Assert.False(File.Exists(FileHandling.GetConfigFilePath()))
+        Registry.SaveGALSetting("Program Options", "", "IMGAccess", "Y")
+        Assert.True(LogIn.LogIntoImaging(Nothing, "ACCESS", False, True))
+        Assert.True(File.Exists(FileHandling.GetConfigFilePath()))
+    End Sub
+
+    <Fact>
     Public Sub TheLicenceServerRefusesAndTheMainWindowCloses()
         TestDatabase.SignIn(Environment.UserName, "CIRCUIT CLERK")
         Using l_Answerer As New Answerer(), l_Main As New frmMain()

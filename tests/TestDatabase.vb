@@ -28,7 +28,8 @@ Friend Module TestDatabase
 
     ''' <summary>
     ''' Makes a court user with an imaging user row and its group's rules, puts the password in the
-    ''' inter-process server's store, signs in without the licence check and returns the user.
+    ''' inter-process server's store, signs in without the licence check, with imaging access, and
+    ''' returns the user.
     ''' </summary>
     Public Function SignIn(ByVal prmUserID As String, ByVal prmGroupID As String, ByVal ParamArray prmRules() As Short) As ImagingUser
         If Scalar("Select count(*) As N From pg_roles Where rolname = ?", prmUserID) = 0 Then
@@ -41,6 +42,7 @@ Friend Module TestDatabase
             Query("Insert Into GALIMG.IMGUSRGRPRUL(USRGRPID,RULID,GRPID) Values(?,?,?)", prmGroupID & "USERS", l_Rule, prmGroupID)
         Next
         SetPassword(prmUserID, Password)
+        Registry.SaveGALSetting("Program Options", "", "IMGAccess", "Y")
         Assert.True(LogIn.LogIntoImaging(Nothing, prmUserID, False, True))
         Return New ImagingUser(prmUserID)
     End Function
