@@ -26,7 +26,7 @@ Module ErrorHandler
     Friend Sub SendEmail(prmMail As MailMessage)
         prmMail.From = New MailAddress(Environment.UserName & "@" & Environment.MachineName)
         RaiseEvent BeforeEmailSend(Nothing, New EmailEventArgs(prmMail))
-        Using l_Client As New SmtpClient(Registry.GetGALSetting(My.Application.Info.ProductName, String.Empty, "SMTPHost", String.Empty))
+        Using l_Client As New SmtpClient(Registry.GetGALSetting(Updater.SettingsName, String.Empty, "SMTPHost", String.Empty))
             l_Client.Timeout = 10000
             l_Client.Send(prmMail)
         End Using

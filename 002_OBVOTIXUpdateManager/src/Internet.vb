@@ -7,7 +7,7 @@ Module Internet
     ''' (host or host:port) names the server to ask in place of the given host.
     ''' </summary>
     Public Function IsInternetAccessible(prmHost As String) As Boolean
-        Dim l_Host As String = Registry.GetGALSetting(My.Application.Info.ProductName, String.Empty, "InternetCheckHost", prmHost)
+        Dim l_Host As String = Registry.GetGALSetting(Updater.SettingsName, String.Empty, "InternetCheckHost", prmHost)
         Try
             Dim l_Request As WebRequest = WebRequest.Create("http://" & l_Host & "/")
             l_Request.Method = "HEAD"
