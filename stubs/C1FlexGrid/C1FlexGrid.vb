@@ -532,6 +532,8 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Puts the view's current cell on Row/Col (or on none).</summary>
         Private Sub SelectViewCell()
             If UpdateDepth > 0 OrElse ViewDirty Then Return
+            ' A pending edit is committed first, so that it reaches the grid as the user's.
+            If View.IsCurrentCellInEditMode Then View.EndEdit()
             Filling = True
             Try
                 Dim l_Cell As DataGridViewCell = Nothing
@@ -567,20 +569,26 @@ Namespace C1.Win.C1FlexGrid
             Next
             If Not propStyles.Highlight.BackColor.IsEmpty Then e.CellStyle.SelectionBackColor = propStyles.Highlight.BackColor
             If Not propStyles.Highlight.ForeColor.IsEmpty Then e.CellStyle.SelectionForeColor = propStyles.Highlight.ForeColor
-            If e.ColumnIndex = propTree.Column AndAlso propRows(l_Row).IsNode Then
-                Dim l_Node As Node = propRows(l_Row).Node
-                e.CellStyle.Padding = New Padding(l_Node.Level * TreeIndent + If(l_Node.Image Is Nothing, 0, l_Node.Image.Width + 2), 0, 0, 0)
-            End If
         End Sub
 
-        ''' <summary>Draws a tree node's image in front of its text.</summary>
+        ''' <summary>Draws the tree column: a node's text indented by its level, with its image in front.</summary>
         Private Sub View_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs) Handles View.CellPainting
             If e.ColumnIndex <> propTree.Column OrElse Not ViewCellReady(e.RowIndex, e.ColumnIndex) Then Return
             Dim l_Row As Row = propRows(e.RowIndex + propRows.Fixed)
-            If Not l_Row.IsNode OrElse l_Row.Node.Image Is Nothing Then Return
-            Dim l_Image As Image = l_Row.Node.Image
-            e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
-            e.Graphics.DrawImage(l_Image, e.CellBounds.X + l_Row.Node.Level * TreeIndent + 1, e.CellBounds.Y + (e.CellBounds.Height - l_Image.Height) \ 2, l_Image.Width, l_Image.Height)
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
+            Dim l_X As Integer = e.CellBounds.X + 2
+            Dim l_Image As Image = Nothing
+            If l_Row.IsNode Then
+                l_X += l_Row.Node.Level * TreeIndent
+                l_Image = l_Row.Node.Image
+            End If
+            If l_Image IsNot Nothing Then
+                e.Graphics.DrawImage(l_Image, l_X, e.CellBounds.Y + (e.CellBounds.Height - l_Image.Height) \ 2, l_Image.Width, l_Image.Height)
+                l_X += l_Image.Width + 2
+            End If
+            Dim l_Selected As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
+            TextRenderer.DrawText(e.Graphics, CStr(e.FormattedValue), e.CellStyle.Font, New Rectangle(l_X, e.CellBounds.Y, Math.Max(0, e.CellBounds.Right - l_X), e.CellBounds.Height),
+                                  If(l_Selected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix)
             e.Handled = True
         End Sub
 
@@ -597,7 +605,8 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub View_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs) Handles View.CellBeginEdit
             If Filling Then Return
-            If Not propAllowEditing Then
+            ' Check boxes never enter the view's edit mode: ToggleCheck edits them.
+            If Not propAllowEditing OrElse IsBooleanCol(e.ColumnIndex) Then
                 e.Cancel = True
                 Return
             End If
@@ -615,10 +624,20 @@ Namespace C1.Win.C1FlexGrid
             propEditor = Nothing
         End Sub
 
-        ''' <summary>A check box takes effect at the click, not when the cell is left.</summary>
-        Private Sub View_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As EventArgs) Handles View.CurrentCellDirtyStateChanged
-            If View.IsCurrentCellDirty AndAlso TypeOf View.CurrentCell Is DataGridViewCheckBoxCell Then View.CommitEdit(DataGridViewDataErrorContexts.Commit)
-        End Sub
+        ''' <summary>
+        ''' Toggles a check box cell that the user clicks or presses Space on, as an edit of the
+        ''' grid (BeforeEdit may refuse it); the view's own toggling is not used. False for other cells.
+        ''' </summary>
+        Private Function ToggleCheck(ByVal prmViewRow As Integer, ByVal prmCol As Integer) As Boolean
+            If prmViewRow < 0 OrElse prmCol < 0 OrElse Not IsBooleanCol(prmCol) Then Return False
+            Dim l_Args As New RowColEventArgs(prmViewRow + propRows.Fixed, prmCol)
+            If propAllowEditing Then RaiseEvent BeforeEdit(Me, l_Args)
+            If propAllowEditing AndAlso Not l_Args.Cancel Then
+                SetCellCheck(l_Args.Row, prmCol, If(GetCellCheck(l_Args.Row, prmCol) = CheckEnum.Checked, CheckEnum.Unchecked, CheckEnum.Checked))
+                RaiseEvent AfterEdit(Me, l_Args)
+            End If
+            Return True
+        End Function
 
         Private Sub View_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles View.CellValueChanged
             If Filling OrElse e.RowIndex < 0 Then Return
@@ -659,7 +678,10 @@ Namespace C1.Win.C1FlexGrid
 
 #End Region
 
-        ''' <summary>The hosted view; Enter moves across when KeyActionEnter says so, and the focus rectangle follows FocusRect.</summary>
+        ''' <summary>
+        ''' The hosted view. Check boxes toggle through the grid; Enter moves across when
+        ''' KeyActionEnter says so; the focus rectangle follows FocusRect.
+        ''' </summary>
         Private Class GridView
             Inherits DataGridView
 
@@ -678,6 +700,20 @@ Namespace C1.Win.C1FlexGrid
                 If e.KeyData = Keys.Enter AndAlso Owner.KeyActionEnter = KeyActionEnum.MoveAcross Then Return ProcessTabKey(Keys.Tab)
                 Return MyBase.ProcessDataGridViewKey(e)
             End Function
+
+            Protected Overrides Sub OnCellContentClick(ByVal e As DataGridViewCellEventArgs)
+                If Not Owner.ToggleCheck(e.RowIndex, e.ColumnIndex) Then MyBase.OnCellContentClick(e)
+            End Sub
+
+            Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+                If e.KeyData = Keys.Space AndAlso Owner.ToggleCheck(CurrentCellAddress.Y, CurrentCellAddress.X) Then Return
+                MyBase.OnKeyDown(e)
+            End Sub
+
+            Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
+                If e.KeyData = Keys.Space AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then Return
+                MyBase.OnKeyUp(e)
+            End Sub
 
             Protected Overrides ReadOnly Property ShowFocusCues() As Boolean
                 Get

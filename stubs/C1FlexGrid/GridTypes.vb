@@ -72,7 +72,7 @@ Namespace C1.Win.C1FlexGrid
 
     ''' <summary>Which column shows the tree and how; the indent is drawn in that column.</summary>
     Public Class GridTree
-        Public Column As Integer
+        Public Column As Integer = -1
         Public LineColor As Color
         Public Style As TreeStyleFlags
     End Class
