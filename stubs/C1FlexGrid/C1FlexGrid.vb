@@ -185,7 +185,16 @@ Namespace C1.Win.C1FlexGrid
             FlushView()
             If prmRow < propRows.Fixed Then
                 ApplyHeaderStyle()
-                View.AutoResizeColumnHeadersHeight()
+                If propStyles.Fixed.WordWrap Then
+                    ' Wrapped captions are measured here and drawn by View_CellPainting.
+                    Dim l_Height As Integer = View.Font.Height + 6
+                    For Each l_ViewCol As DataGridViewColumn In View.Columns
+                        If l_ViewCol.Visible Then l_Height = Math.Max(l_Height, TextRenderer.MeasureText(l_ViewCol.HeaderText, View.Font, New Size(l_ViewCol.Width - 6, 0), TextFormatFlags.WordBreak).Height + 6)
+                    Next
+                    View.ColumnHeadersHeight = l_Height
+                Else
+                    View.AutoResizeColumnHeadersHeight()
+                End If
             ElseIf prmRow - propRows.Fixed < View.Rows.Count Then
                 View.AutoResizeRow(prmRow - propRows.Fixed)
             End If
@@ -571,8 +580,17 @@ Namespace C1.Win.C1FlexGrid
             If Not propStyles.Highlight.ForeColor.IsEmpty Then e.CellStyle.SelectionForeColor = propStyles.Highlight.ForeColor
         End Sub
 
-        ''' <summary>Draws the tree column: a node's text indented by its level, with its image in front.</summary>
+        ''' <summary>
+        ''' Draws wrapped captions (Styles.Fixed.WordWrap) and the tree column: a node's text
+        ''' indented by its level, with its image in front.
+        ''' </summary>
         Private Sub View_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs) Handles View.CellPainting
+            If e.RowIndex = -1 AndAlso e.ColumnIndex >= 0 AndAlso propStyles.Fixed.WordWrap Then
+                e.Paint(e.ClipBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
+                TextRenderer.DrawText(e.Graphics, CStr(e.FormattedValue), e.CellStyle.Font, Rectangle.Inflate(e.CellBounds, -3, -2), e.CellStyle.ForeColor,
+                                      TextFormatFlags.WordBreak Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix)
+                e.Handled = True
+            End If
             If e.ColumnIndex <> propTree.Column OrElse Not ViewCellReady(e.RowIndex, e.ColumnIndex) Then Return
             Dim l_Row As Row = propRows(e.RowIndex + propRows.Fixed)
             e.Paint(e.ClipBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
