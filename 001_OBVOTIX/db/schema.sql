@@ -71,7 +71,7 @@ CREATE TABLE galimg.imgreclock (
 CREATE TABLE galimg.imgevntlog (
   grpid varchar(20), usrid varchar(10), logdate integer, logtime smallint, evntdesc varchar(255),
   imggrpid integer, caseyear smallint, casetype varchar(4), caseseqnum integer,
-  miscname varchar(50), clientno integer, invid integer, action varchar(20));
+  miscname varchar(50), clientno integer, invid integer, action varchar(30));
 
 CREATE TABLE galimg.imgfilecodes (
   imgfcid integer, evtcod integer, fcdesc varchar(100), efilecode integer, secure varchar(1),
