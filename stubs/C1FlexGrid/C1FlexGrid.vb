@@ -52,6 +52,8 @@ Namespace C1.Win.C1FlexGrid
             View.MultiSelect = False
             View.EnableHeadersVisualStyles = False
             View.EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2
+            ' Mono's combo cell makes the form's binding context on its first edit, which ends that edit.
+            View.BindingContext = New BindingContext()
             Controls.Add(View)
             propRows.Count = 1
         End Sub
