@@ -83,7 +83,7 @@ Friend Class frmEditSeals
         End If
         If Not String.IsNullOrEmpty(Me.txtSealPath.Text.Trim) Then
             Dim objFS As New System.IO.FileStream(Me.txtSealPath.Text, FileMode.OpenOrCreate, FileAccess.Read)
-            Dim arrSig(CInt(objFS.Length)) As Byte
+            Dim arrSig(CInt(objFS.Length) - 1) As Byte
 
             objFS.Read(arrSig, 0, CInt(objFS.Length))
             objFS.Close()
