@@ -409,9 +409,13 @@ Namespace C1.Win.C1FlexGrid
             End If
             Filling = True
             Try
-                For i As Integer = 1 To prmCount
-                    View.Rows.RemoveAt(prmIndex - propRows.Fixed)
-                Next
+                If prmCount = View.Rows.Count Then
+                    View.Rows.Clear()
+                Else
+                    For i As Integer = 1 To prmCount
+                        View.Rows.RemoveAt(prmIndex - propRows.Fixed)
+                    Next
+                End If
             Finally
                 Filling = False
             End Try
@@ -419,12 +423,12 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Friend Sub RowChanged(ByVal prmRow As Row)
-            Dim l_Index As Integer = propRows.List.IndexOf(prmRow)
-            If l_Index < propRows.Fixed Then Return
             If Not ViewReady() Then
                 LayoutView()
                 Return
             End If
+            Dim l_Index As Integer = propRows.List.IndexOf(prmRow)
+            If l_Index < propRows.Fixed Then Return
             Filling = True
             Try
                 FillViewRow(l_Index)
