@@ -24,7 +24,6 @@ Namespace C1.Win.C1FlexGrid
         Private propRow As Integer = -1
         Private propCol As Integer = -1
         Private propMouseRow As Integer = -1
-        Private propMouseCol As Integer = -1
         Private propAllowEditing As Boolean = True
         Private propSelectionMode As SelectionModeEnum
         Private propEditor As Control
@@ -87,7 +86,7 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        ''' <summary>Styles of the form "Normal{BackColor:Window;ForeColor:WindowText;WordWrap:True;}" (one {} per style).</summary>
+        ''' <summary>Styles of the form "Normal{BackColor:Window;ForeColor:WindowText;}" (one {} per style).</summary>
         Public WriteOnly Property StyleInfo() As String
             Set(ByVal value As String)
                 Dim l_Colors As New ColorConverter()
@@ -98,7 +97,6 @@ Namespace C1.Win.C1FlexGrid
                         Select Case l_Item.Groups(1).Value
                             Case "BackColor" : l_Style.BackColor = CType(l_Colors.ConvertFromInvariantString(l_Value), Color)
                             Case "ForeColor" : l_Style.ForeColor = CType(l_Colors.ConvertFromInvariantString(l_Value), Color)
-                            Case "WordWrap" : l_Style.WordWrap = CBool(l_Value)
                         End Select
                     Next
                 Next
@@ -343,12 +341,6 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public ReadOnly Property MouseCol() As Integer
-            Get
-                Return propMouseCol
-            End Get
-        End Property
-
         ''' <summary>The control editing the current cell, while a cell is being edited.</summary>
         Public ReadOnly Property Editor() As Control
             Get
@@ -522,7 +514,6 @@ Namespace C1.Win.C1FlexGrid
             With View.ColumnHeadersDefaultCellStyle
                 .BackColor = propStyles.Fixed.BackColor
                 .ForeColor = propStyles.Fixed.ForeColor
-                .WrapMode = If(propStyles.Fixed.WordWrap, DataGridViewTriState.True, DataGridViewTriState.False)
             End With
         End Sub
 
@@ -639,8 +630,39 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub View_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles View.EditingControlShowing
             propEditor = e.Control
+            RemoveHandler e.Control.KeyDown, AddressOf Editor_KeyDown
+            AddHandler e.Control.KeyDown, AddressOf Editor_KeyDown
             RaiseEvent SetupEditor(Me, New RowColEventArgs(View.CurrentCellAddress.Y + propRows.Fixed, View.CurrentCellAddress.X))
         End Sub
+
+        ''' <summary>Enter in the editor (which Mono's view leaves to the editor) ends the edit like Enter in the view.</summary>
+        Private Sub Editor_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+            If e.KeyData <> Keys.Enter Then Return
+            e.Handled = True
+            e.SuppressKeyPress = True
+            EnterKey()
+        End Sub
+
+        ''' <summary>Commits the edit and moves down, or across (then to the next row) when KeyActionEnter is MoveAcross.</summary>
+        Private Function EnterKey() As Boolean
+            View.EndEdit()
+            Dim l_Address As Point = View.CurrentCellAddress
+            If l_Address.Y < 0 Then Return True
+            Dim l_Col As Integer = l_Address.X
+            Dim l_Row As Integer = l_Address.Y
+            Do
+                If KeyActionEnter = KeyActionEnum.MoveAcross AndAlso l_Col < View.Columns.Count - 1 Then
+                    l_Col += 1
+                ElseIf l_Row < View.Rows.Count - 1 Then
+                    l_Row += 1
+                    If KeyActionEnter = KeyActionEnum.MoveAcross Then l_Col = 0
+                Else
+                    Return True
+                End If
+            Loop Until View.Rows(l_Row).Cells(l_Col).Visible
+            View.CurrentCell = View.Rows(l_Row).Cells(l_Col)
+            Return True
+        End Function
 
         Private Sub View_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles View.CellEndEdit
             propEditor = Nothing
@@ -688,7 +710,6 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub TrackMouse(ByVal e As MouseEventArgs)
             Dim l_Hit As DataGridView.HitTestInfo = View.HitTest(e.X, e.Y)
-            propMouseCol = l_Hit.ColumnIndex
             If l_Hit.RowIndex >= 0 Then
                 propMouseRow = l_Hit.RowIndex + propRows.Fixed
             ElseIf l_Hit.Type = DataGridViewHitTestType.ColumnHeader Then
@@ -701,8 +722,8 @@ Namespace C1.Win.C1FlexGrid
 #End Region
 
         ''' <summary>
-        ''' The hosted view. Check boxes toggle through the grid; Enter moves across when
-        ''' KeyActionEnter says so; the focus rectangle follows FocusRect.
+        ''' The hosted view. Check boxes toggle through the grid; Enter moves as KeyActionEnter
+        ''' says; the focus rectangle follows FocusRect.
         ''' </summary>
         Private Class GridView
             Inherits DataGridView
@@ -714,12 +735,12 @@ Namespace C1.Win.C1FlexGrid
             End Sub
 
             Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
-                If keyData = Keys.Enter AndAlso Owner.KeyActionEnter = KeyActionEnum.MoveAcross Then Return ProcessTabKey(Keys.Tab)
+                If keyData = Keys.Enter Then Return Owner.EnterKey()
                 Return MyBase.ProcessDialogKey(keyData)
             End Function
 
             Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
-                If e.KeyData = Keys.Enter AndAlso Owner.KeyActionEnter = KeyActionEnum.MoveAcross Then Return ProcessTabKey(Keys.Tab)
+                If e.KeyData = Keys.Enter Then Return Owner.EnterKey()
                 Return MyBase.ProcessDataGridViewKey(e)
             End Function
 
