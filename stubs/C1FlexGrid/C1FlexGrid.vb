@@ -28,7 +28,7 @@ Namespace C1.Win.C1FlexGrid
         Private propSelectionMode As SelectionModeEnum
         Private propEditor As Control
 
-        Public FocusRect As FocusRectEnum
+        Public FocusRect As FocusRectEnum = FocusRectEnum.Light
         Public KeyActionTab As KeyActionEnum = KeyActionEnum.MoveAcrossOut
         Public KeyActionEnter As KeyActionEnum = KeyActionEnum.MoveDown
         Public UseCompatibleTextRendering As Boolean
@@ -57,16 +57,11 @@ Namespace C1.Win.C1FlexGrid
 
 #Region "Layout"
 
-        ''' <summary>Columns of the form "Count,Fixed,Columns:0{Name:"X";Caption:"Y";Width:60;Visible:False;DataType:System.Boolean;}" (one {} per column).</summary>
+        ''' <summary>Columns of the form "Columns:0{Name:"X";Caption:"Y";Width:60;Visible:False;DataType:System.Boolean;}" (one {} per column, by index).</summary>
         Public WriteOnly Property ColumnInfo() As String
             Set(ByVal value As String)
                 BeginUpdate()
                 propCols.Clear()
-                Dim l_Head As Match = Regex.Match(value, "^(\d+),(\d+),")
-                If l_Head.Success Then
-                    propCols.Add(CInt(l_Head.Groups(1).Value))
-                    propCols.Fixed = CInt(l_Head.Groups(2).Value)
-                End If
                 For Each l_ColMatch As Match In Regex.Matches(value, "(\d+)\{([^}]*)\}")
                     Dim l_Index As Integer = CInt(l_ColMatch.Groups(1).Value)
                     If l_Index >= propCols.Count Then propCols.Add(l_Index - propCols.Count + 1)

@@ -9,17 +9,16 @@ Namespace C1.Win.C1FlexGrid
     End Enum
 
     Public Enum SelectionModeEnum
-        [Default] = 0
         Cell = 1
         Row = 3
     End Enum
 
     Public Enum FocusRectEnum
         None = 0
+        Light = 1
     End Enum
 
     Public Enum KeyActionEnum
-        None = 0
         MoveDown = 1
         MoveAcross = 2
         MoveAcrossOut = 3
@@ -27,9 +26,6 @@ Namespace C1.Win.C1FlexGrid
 
     <Flags()>
     Public Enum TreeStyleFlags
-        None = 0
-        Lines = 1
-        Symbols = 2
         Simple = 3
         ButtonBar = 4
         Leaf = 8

@@ -235,7 +235,6 @@ Namespace C1.Win.C1FlexGrid
     Public Class ColumnCollection
         Private ReadOnly Grid As C1FlexGrid
         Friend ReadOnly List As New List(Of Column)
-        Private propFixed As Integer
 
         Friend Sub New(ByVal prmGrid As C1FlexGrid)
             Grid = prmGrid
@@ -260,16 +259,6 @@ Namespace C1.Win.C1FlexGrid
             Get
                 Return List.Count
             End Get
-        End Property
-
-        Public Property Fixed() As Integer
-            Get
-                Return propFixed
-            End Get
-            Set(ByVal value As Integer)
-                propFixed = value
-                Grid.ColumnsChanged()
-            End Set
         End Property
 
         ''' <summary>Appends prmCount empty columns.</summary>
