@@ -34,7 +34,7 @@ CREATE TABLE galimg.imgusr (
 CREATE TABLE galimg.imgcase (
   imggrpid integer, grpid varchar(20), ncicod varchar(10), caseyear smallint, casetype varchar(4),
   caseseqnum integer, miscname varchar(50), secured varchar(1), moddate integer,
-  archived varchar(1) DEFAULT 'N');
+  archived varchar(1) DEFAULT 'N', invid integer, clientno integer);
 
 CREATE TABLE galimg.imgdoc (
   docid integer PRIMARY KEY, docdesc varchar(100), storedtype varchar(10), secured varchar(1),

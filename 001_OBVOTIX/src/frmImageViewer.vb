@@ -39,7 +39,7 @@ Public Class frmImageViewer
         Dim l_Reader As New DataReader
         l_Reader.Connect("Select LITID, LITTYPE, LITNUM, LITNAME From GALIMG.IMGLIT Where IMGGRPID = ? And DELETED = 'N' Order By LITTYPE, LITNUM", ImgGrpID)
         Do While l_Reader.Read
-            tvwDocuments.Nodes.Add("L" & l_Reader.GetInteger("LITID"), ImagingSharedSubs.FormatLitigantName(l_Reader.GetString("LITTYPE"), l_Reader.GetShort("LITNUM"), l_Reader.GetString("LITNAME")))
+            tvwDocuments.Nodes.Add("L" & l_Reader.GetInteger("LITID"), ImagingFunctions.FormatLitigantName(l_Reader.GetString("LITTYPE"), l_Reader.GetShort("LITNUM"), l_Reader.GetString("LITNAME")))
         Loop
         l_Reader.Connect("Select G.LITID, D.DOCID, D.DOCDESC From GALIMG.IMGGRPDOC as G Join GALIMG.IMGDOC as D On D.DOCID = G.DOCID Where G.IMGGRPID = ? And D.DELETED = 'N' Order By D.DOCDESC", ImgGrpID)
         Do While l_Reader.Read

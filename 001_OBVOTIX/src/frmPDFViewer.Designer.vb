@@ -35,7 +35,7 @@ Partial Class frmPDFViewer
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(660, 700)
+        Me.ClientSize = New System.Drawing.Size(660, 600)
         Me.Controls.Add(Me.pdfPageView)
         Me.Name = "frmPDFViewer"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen

@@ -32,14 +32,16 @@ Namespace O2S.Components.PDFView4NET
 
             Dim l_Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
             Directory.CreateDirectory(l_Folder)
-            Dim l_Start As New ProcessStartInfo("pdftoppm", "-png -r 72 """ & propDocument.FilePath & """ """ & Path.Combine(l_Folder, "page") & """")
+            ' The program's paths may hold backslashes, which only Mono's own file calls map.
+            Dim l_File As String = propDocument.FilePath.Replace("\"c, Path.DirectorySeparatorChar)
+            Dim l_Start As New ProcessStartInfo("pdftoppm", "-png -r 72 """ & l_File & """ """ & Path.Combine(l_Folder, "page") & """")
             l_Start.UseShellExecute = False
             Using l_Process As Process = Process.Start(l_Start)
                 l_Process.WaitForExit()
             End Using
             ' pdftoppm pads the page numbers to one width, so the names sort in page order.
-            For Each l_File As String In Directory.GetFiles(l_Folder, "*.png").OrderBy(Function(f) f)
-                Using l_Image As Image = Image.FromFile(l_File)
+            For Each l_Page As String In Directory.GetFiles(l_Folder, "*.png").OrderBy(Function(f) f)
+                Using l_Image As Image = Image.FromFile(l_Page)
                     Controls.Add(New PictureBox With {.Image = New Bitmap(l_Image), .SizeMode = PictureBoxSizeMode.AutoSize, .BorderStyle = BorderStyle.FixedSingle})
                 End Using
             Next
