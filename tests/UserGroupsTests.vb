@@ -23,7 +23,8 @@ Public Class UserGroupsTests
     End Sub
 
     Private Shared Function OpenGroups(ByVal prmUserID As String, ByVal prmGroupID As String, ByVal prmDrive As Action(Of Form), ByVal ParamArray prmReplies() As DialogResult) As Answerer
-        TestDatabase.Query("Delete From GALIMG.IMGUSRGRP Where GRPID In ('UGRP','UGRP2')")
+        TestDatabase.Query("Delete From GALIMG.IMGUSRGRP")
+        TestDatabase.Query("Delete From GALIMG.IMGUSRGRPRUL")
         MakeGroups({"ADMINISTRATOR", "UGRP", 1}, {"VIEW ONLY", "UGRP", 2}, {"READERS", "UGRP", 2}, {"WRITERS", "UGRP", 2, 3}, {"EMPTY", "UGRP", 2})
         Using l_Main As New frmMain()
             l_Main.CurrentUser = TestDatabase.SignIn(prmUserID, prmGroupID, 1)
@@ -34,11 +35,9 @@ Public Class UserGroupsTests
         End Using
     End Function
 
-    ''' <summary>Makes the groups (name, imaging group, rule IDs) afresh.</summary>
+    ''' <summary>Makes the groups (name, imaging group, rule IDs).</summary>
     Private Shared Sub MakeGroups(ByVal ParamArray prmGroups()() As Object)
         For Each l_Group In prmGroups
-            TestDatabase.Query("Delete From GALIMG.IMGUSRGRP Where USRGRPID = ? And GRPID = ?", l_Group(0), l_Group(1))
-            TestDatabase.Query("Delete From GALIMG.IMGUSRGRPRUL Where USRGRPID = ? And GRPID = ?", l_Group(0), l_Group(1))
             TestDatabase.Query("Insert Into GALIMG.IMGUSRGRP Values(?,?)", l_Group(0), l_Group(1))
             For Each l_Rule As Short In l_Group.Skip(2)
                 TestDatabase.Query("Insert Into GALIMG.IMGUSRGRPRUL Values(?,?,?)", l_Group(0), l_Rule, l_Group(1))

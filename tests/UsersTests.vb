@@ -77,7 +77,7 @@ Public Class UsersTests
 
     Private Function Logged(ByVal prmUserID As String) As String()
         Dim l_Rows As New List(Of String)
-        Using l_Reader = TestDatabase.Query("Select ACTION||' '||EVNTDESC As N From GALIMG.IMGEVNTLOG Where USRID = ? And ACTION Like 'User_%'", prmUserID)
+        Using l_Reader = TestDatabase.Query("Select ACTION||' '||EVNTDESC As N From GALIMG.IMGEVNTLOG Where USRID = ? And ACTION In ('User_Added','User_Modified','User_Deleted')", prmUserID)
             Do While l_Reader.Read()
                 l_Rows.Add(l_Reader("N"))
             Loop
