@@ -6,8 +6,9 @@ Public Class SystemConfigTests
     <Fact>
     Public Sub SaveWritesConfigurationXmlAndLogAndRefusesAnEmptyDefaultPath()
         TestDatabase.Query("Delete From GALCRT.ARYCTY")
-        TestDatabase.Query("Insert Into GALCRT.ARYCTY Values('OH001','ADAMS')")
+        TestDatabase.Query("Insert Into GALCRT.ARYCTY Values('OH001','ADAMS'),('OH002','ALLEN')")
         TestDatabase.Query("Update GALIMG.IMGCFG Set NCICOD = 'OH001', DEFAULTPATH = '/tmp/old/'")
+        File.Delete(FileHandling.GetConfigFilePath())
         Dim l_Repository As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "cfgrepo")).FullName
         Using l_Main As New frmMain()
             l_Main.CurrentUser = TestDatabase.SignIn("CFGUSER", "CIRCUIT CLERK", 1)
@@ -17,6 +18,7 @@ Public Class SystemConfigTests
                                                  l_Loaded = {l_Form.cboCourt.Value, l_Form.txtDefaultPath.Text}
                                                  l_Form.txtDefaultPath.Text = ""
                                                  l_Form.btnSave.PerformClick()
+                                                 l_Form.cboCourt.Value = "OH002"
                                                  l_Form.chkConnectJIMS.Checked = True
                                                  l_Form.txtDefaultPath.Text = "/tmp/images"
                                                  l_Form.txtRepositoryPath.Text = l_Repository
@@ -32,11 +34,11 @@ Public Class SystemConfigTests
         End Using
         Using l_Reader = TestDatabase.Query("Select * From GALIMG.IMGCFG")
             Assert.True(l_Reader.Read())
-            Assert.Equal({"OH001", "Y", "/tmp/images\"}, {l_Reader.GetString("NCICOD"), l_Reader.GetString("CONNECTJIMS"), l_Reader.GetString("DEFAULTPATH")})
+            Assert.Equal({"OH002", "Y", "/tmp/images\"}, {l_Reader.GetString("NCICOD"), l_Reader.GetString("CONNECTJIMS"), l_Reader.GetString("DEFAULTPATH")})
         End Using
         Dim l_Config = Xml.Linq.XElement.Load(FileHandling.GetConfigFilePath())
-        Dim l_County = l_Config.Elements("County").Single(Function(c) c.@NCIC = "OH001")
-        Assert.Equal({"OH001", "R", "ADAMS", "Y", "/tmp/images\", l_Repository & "\"}, {l_Config.@LastNCIC, l_Config.@Printing, l_County.@Name, l_County.@ConnectJIMS, l_County.@DefaultPath, l_County.@RepositoryPath})
+        Dim l_County = l_Config.Elements("County").Single(Function(c) c.@NCIC = "OH002")
+        Assert.Equal({"OH002", "R", "ALLEN", "Y", "/tmp/images\", l_Repository & "\"}, {l_Config.@LastNCIC, l_Config.@Printing, l_County.@Name, l_County.@ConnectJIMS, l_County.@DefaultPath, l_County.@RepositoryPath})
         Assert.Equal(1, TestDatabase.Scalar("Select count(*) As N From GALIMG.IMGEVNTLOG Where USRID = 'CFGUSER' And ACTION = 'SystemConfig_Modified'"))
     End Sub
 

@@ -162,6 +162,7 @@ Friend Class IMGCFG
                         myCfgXml.AddCounty(propNCICCode, CStr(propDBVersion), propConnectToJIMS, propDefaultPath,
                                            propRepositoryPath, CStr(propMicrofilmDate), CStr(propAddOn))
                         myCfgXml.UpdateLastNCIC(propNCICCode)
+                        myCfgXml.UpdatePrinting(myCfgXml.Printing)
                         myCfgXml.SaveXML()
                     End If
                 Else
