@@ -13,6 +13,7 @@ Friend Class Answerer
     Private ReadOnly m_Replies As Queue(Of DialogResult)
     Private ReadOnly m_OnForm As Action(Of Form)
     Private ReadOnly m_Seen As New HashSet(Of Form)
+    Private m_Failure As Exception
     Private WithEvents m_Timer As New Timer With {.Interval = 50}
 
     Public Sub New(ByVal prmOnForm As Action(Of Form), ByVal ParamArray prmReplies() As DialogResult)
@@ -35,13 +36,22 @@ Friend Class Answerer
             ElseIf m_OnForm IsNot Nothing Then
                 ' Run outside the tick, so that message boxes the handler brings up are answered too.
                 Dim l_Target As Form = l_Form
-                l_Form.BeginInvoke(Sub() m_OnForm(l_Target))
+                l_Form.BeginInvoke(Sub()
+                                       Try
+                                           m_OnForm(l_Target)
+                                       Catch ex As Exception
+                                           ' A failed handler closes the window, so the test ends and reports it.
+                                           m_Failure = ex
+                                           l_Target.Close()
+                                       End Try
+                                   End Sub)
             End If
         Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Timer.Dispose()
+        If m_Failure IsNot Nothing Then Throw New Exception("A window's handler failed", m_Failure)
     End Sub
 
 End Class
