@@ -34,7 +34,7 @@ CREATE TABLE galimg.imgusr (
 CREATE TABLE galimg.imgcase (
   imggrpid integer, grpid varchar(20), ncicod varchar(10), caseyear smallint, casetype varchar(4),
   caseseqnum integer, miscname varchar(50), secured varchar(1), moddate integer,
-  archived varchar(1) DEFAULT 'N');
+  archived varchar(1) DEFAULT 'N', invid integer, clientno integer);
 
 CREATE TABLE galimg.imgdoc (
   docid integer PRIMARY KEY, docdesc varchar(100), storedtype varchar(10), secured varchar(1),
@@ -71,7 +71,7 @@ CREATE TABLE galimg.imgreclock (
 CREATE TABLE galimg.imgevntlog (
   grpid varchar(20), usrid varchar(10), logdate integer, logtime smallint, evntdesc varchar(255),
   imggrpid integer, caseyear smallint, casetype varchar(4), caseseqnum integer,
-  miscname varchar(50), clientno integer, invid integer, action varchar(20));
+  miscname varchar(50), clientno integer, invid integer, action varchar(30));
 
 CREATE TABLE galimg.imgfilecodes (
   imgfcid integer, evtcod integer, fcdesc varchar(100), efilecode integer, secure varchar(1),
