@@ -23,6 +23,7 @@ Public Class SystemConfigTests
                                                  l_Form.txtDefaultPath.Text = "/tmp/images"
                                                  l_Form.txtRepositoryPath.Text = l_Repository
                                                  l_Form.optPrint_1.Checked = True
+                                                 l_Form.chkCriminalEFile.Checked = True
                                                  l_Form.btnSave.PerformClick()
                                                  l_Form.Close()
                                              End Sub, DialogResult.OK, DialogResult.Yes)
@@ -39,6 +40,10 @@ Public Class SystemConfigTests
         Dim l_Config = Xml.Linq.XElement.Load(FileHandling.GetConfigFilePath())
         Dim l_County = l_Config.Elements("County").Single(Function(c) c.@NCIC = "OH002")
         Assert.Equal({"OH002", "R", "ALLEN", "Y", "/tmp/images\", l_Repository & "\"}, {l_Config.@LastNCIC, l_Config.@Printing, l_County.@Name, l_County.@ConnectJIMS, l_County.@DefaultPath, l_County.@RepositoryPath})
+        ' The add-ons are kept as one number in the county's Printer attribute: 2 is Criminal E-File alone.
+        Assert.Equal("2", l_County.@Printer)
+        Assert.True(AddOns.CheckForAddOn(AddOns.ImgAddOn.jmCriminalEFile))
+        Assert.False(AddOns.CheckForAddOn(AddOns.ImgAddOn.jmEAppeal))
         Assert.Equal(1, TestDatabase.Scalar("Select count(*) As N From GALIMG.IMGEVNTLOG Where USRID = 'CFGUSER' And ACTION = 'SystemConfig_Modified'"))
     End Sub
 
