@@ -13,6 +13,7 @@ Friend Class Answerer
     Private ReadOnly m_Replies As Queue(Of DialogResult)
     Private ReadOnly m_OnForm As Action(Of Form)
     Private ReadOnly m_Seen As New HashSet(Of Form)
+    Private ReadOnly m_Handled As New List(Of Form)
     Private m_Failure As Exception
     Private WithEvents m_Timer As New Timer With {.Interval = 50}
 
@@ -36,6 +37,7 @@ Friend Class Answerer
             ElseIf m_OnForm IsNot Nothing Then
                 ' Run outside the tick, so that message boxes the handler brings up are answered too.
                 Dim l_Target As Form = l_Form
+                m_Handled.Add(l_Form)
                 l_Form.BeginInvoke(Sub()
                                        Try
                                            m_OnForm(l_Target)
@@ -51,6 +53,10 @@ Friend Class Answerer
 
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Timer.Dispose()
+        ' The code leaves some closed dialogs undisposed; Mono's finalizer can't dispose an owned form.
+        For Each l_Form As Form In Enumerable.Reverse(m_Handled)
+            l_Form.Dispose()
+        Next
         If m_Failure IsNot Nothing Then Throw New Exception("A window's handler failed", m_Failure)
     End Sub
 
