@@ -24,6 +24,11 @@ Public Class ErrorLogTests
     Public Sub ReportWritesTheLogAndTheDumpAndOffersMail()
         Dim l_Log As String = Path.Combine(App.App.Path, "Error.log")
         File.Delete(l_Log)
+        ' The configuration names the county as sign-in writes it.
+        TestDatabase.Query("Insert Into GALCRT.ARYCTY Values('OH003','ASHLAND')")
+        TestDatabase.Query("Update GALIMG.IMGCFG Set NCICOD = 'OH003'")
+        File.Delete(FileHandling.GetConfigFilePath())
+        ImagingSharedSubs.UpdateConfigSettings(False)
 
         Using l_Answerer As New Answerer(DialogResult.OK, DialogResult.No)
             ErrorLog.ReportError(NestedError(), "Jane Clerk", "JCLERK", "Could not save")
@@ -56,6 +61,7 @@ Public Class ErrorLogTests
         Assert.DoesNotContain("User ID", l_Entries(1))
         Assert.DoesNotContain("Error Message", l_Entries(1))
         For Each l_Entry As String In l_Entries
+            Assert.Contains("County: ASHLAND", l_Entry)
             Assert.Contains("InnerException: System.ApplicationException: write failed", l_Entry)
             Assert.Contains("InnerException: System.IO.IOException: disk gone", l_Entry)
         Next

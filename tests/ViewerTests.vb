@@ -27,17 +27,25 @@ Public Class ViewerTests
 
     ''' <summary>
     ''' Starts the program with prmArgs; prmOnWindow drives each window it opens, which is then closed.
+    ''' Gives the message boxes' texts.
     ''' </summary>
-    Private Sub Start(ByVal prmOnWindow As Action(Of Form), ByVal ParamArray prmArgs() As String)
-        Using New Answerer(Sub(f)
-                               m_Windows.Add(f)
-                               prmOnWindow(f)
-                               f.Close()
-                           End Sub)
+    Private Function Start(ByVal prmOnWindow As Action(Of Form), ByVal ParamArray prmArgs() As String) As List(Of String)
+        Using l_Answerer As New Answerer(Sub(f)
+                                             m_Windows.Add(f)
+                                             prmOnWindow(f)
+                                             f.Close()
+                                         End Sub)
             StartUp.Main(prmArgs)
+            ' Takes the quit message that the program's shut-down leaves behind.
+            Application.DoEvents()
+            Return l_Answerer.Messages
         End Using
-        ' Takes the quit message that the program's shut-down leaves behind.
-        Application.DoEvents()
+    End Function
+
+    Private Shared Sub OpenFirstDocument(ByVal prmViewer As Form)
+        Dim l_Tree As TreeView = Documents(prmViewer)
+        l_Tree.SelectedNode = l_Tree.Nodes(0).Nodes(0)
+        CType(prmViewer.Controls.Find("btnOpen", True)(0), Button).PerformClick()
     End Sub
 
     Private Shared Function Documents(ByVal prmViewer As Form) As TreeView
@@ -51,6 +59,13 @@ Public Class ViewerTests
               "1", "CA", "1", "x", "77")
         Assert.Equal("24CM15", m_Windows.Single.Tag)
         Assert.Equal({"D -001 SMITH, JOHN/MOTION"}, l_Nodes)
+    End Sub
+
+    <Fact>
+    Public Sub ACallWithNoInventoryIdAndNoClientNumberNamesNoRecord()
+        ' 7701's client number is 0, as an empty one reads.
+        Assert.Equal({"No images exist for Client No: ."}, Start(Sub(f) Return, "0", "CR", "1", "", "5", "0", "100"))
+        Assert.Empty(m_Windows)
     End Sub
 
     <Fact>
@@ -72,14 +87,26 @@ Public Class ViewerTests
                   If f.Name = "frmPDFViewer" Then
                       l_Pages = f.Controls.Find("pdfPageView", True)(0).Controls.Count
                   Else
-                      Dim l_Tree As TreeView = Documents(f)
-                      l_Tree.SelectedNode = l_Tree.Nodes(0).Nodes(0)
-                      CType(f.Controls.Find("btnOpen", True)(0), Button).PerformClick()
+                      OpenFirstDocument(f)
                   End If
               End Sub, "1", "CA", "1", "x", "77")
         Assert.Equal({"frmImageViewer", "frmPDFViewer"}, m_Windows.Select(Function(w) w.Name))
         Assert.Equal("MOTION", m_Windows(1).Text)
         Assert.Equal(1, l_Pages)
+    End Sub
+
+    <Fact>
+    Public Sub ADocumentThatIsNoPDFIsReportedAndTheViewerStaysOpen()
+        File.WriteAllText(Path.Combine(Path.GetTempPath(), "obvotix-viewer-tests", "CLERK", "24CM15", "77001.PDF"), "not a PDF")
+        Dim l_StillOpen As Boolean
+        Dim l_Messages = Start(Sub(f)
+                                   If f.Name <> "frmImageViewer" Then Return
+                                   OpenFirstDocument(f)
+                                   l_StillOpen = f.Visible
+                               End Sub, "1", "CA", "1", "x", "77")
+        Assert.Equal("Error: The file is not a valid PDF document.", l_Messages(0))
+        Assert.StartsWith("A diagnostic file, ", l_Messages(2))
+        Assert.True(l_StillOpen)
     End Sub
 
 End Class

@@ -44,7 +44,7 @@ Module ImagingFunctions
     End Function
 
     Public Function GetCountyName() As String
-        Return GetConfigItem("County")
+        Return GetConfigItem("Name")
     End Function
 
     ''' <summary>

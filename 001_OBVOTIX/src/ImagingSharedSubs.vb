@@ -149,7 +149,7 @@ Module ImagingSharedSubs
     End Function
 
     Public Function GetCountyName() As String
-        Return GetConfigItem("County")
+        Return GetConfigItem("Name")
     End Function
 
     Public Function DBVer() As Integer

@@ -15,14 +15,14 @@ Namespace Imaging
 
         ''' <summary>
         ''' The record is found by its inventory ID when that is a positive number, else by its client
-        ''' number.
+        ''' number when that is; with neither, no record is named.
         ''' </summary>
         Public Sub DisplayImageViewer(ByVal prmInvID As String, ByVal prmImaged As Short, ByVal prmModule As String, ByVal prmVersion As Integer, ByVal prmClientNo As String, ByVal prmDocCode As Short, ByVal prmID1 As Integer, ByVal prmRouting As ExternalGlobalConstants.Routing, ByVal prmID2 As Integer, ByVal prmUser As Integer, ByVal prmParent As Integer)
             If NumericFunctions.IsNumber(prmInvID) AndAlso Val(prmInvID) > 0 Then
                 adoIMGCASE.Connect("Select * From GALIMG.IMGCASE Where INVID = ?", CInt(prmInvID))
                 ShowViewer(jmInvIDLbl & prmInvID)
             Else
-                adoIMGCASE.Connect("Select * From GALIMG.IMGCASE Where CLIENTNO = ?", CInt(Val(prmClientNo)))
+                If Val(prmClientNo) > 0 Then adoIMGCASE.Connect("Select * From GALIMG.IMGCASE Where CLIENTNO = ?", CInt(Val(prmClientNo)))
                 ShowViewer(jmClientNoLbl & prmClientNo)
             End If
         End Sub

@@ -18,14 +18,19 @@ Public Class frmPDFViewer
     Public Property AllowPageRemoval As Boolean
 
     Private Sub frmPDFViewer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Text = DocumentDisplayName
-        Dim l_Doc As New PDFDocument
-        l_Doc.Load(DocumentName)
-        pdfPageView.Document = l_Doc
+        Try
+            Text = DocumentDisplayName
+            Dim l_Doc As New PDFDocument
+            l_Doc.Load(DocumentName)
+            pdfPageView.Document = l_Doc
+        Catch ex As Exception
+            Call ErrorLog.ReportError(ex, "", "", "")
+            Me.Close()
+        End Try
     End Sub
 
     Private Sub frmPDFViewer_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        pdfPageView.Document.Close()
+        If pdfPageView.Document IsNot Nothing Then pdfPageView.Document.Close()
     End Sub
 
 End Class
