@@ -5,6 +5,14 @@ Public Class MiscConvertTests
 
     <Fact>
     Public Sub AMiscGroupOfTheUsersGroupGetsACaseNumberThatIsNotTaken()
+        Dim l_Repository As String = Path.Combine(Path.GetTempPath(), "obvotix-misc-tests")
+        If Directory.Exists(l_Repository) Then Directory.Delete(l_Repository, True)
+        Directory.CreateDirectory(Path.Combine(l_Repository, "MISCGROUP"))
+        File.WriteAllText(Path.Combine(l_Repository, "MISCGROUP", "80101.PDF"), "document")
+        File.Delete(FileHandling.GetConfigFilePath())
+        TestDatabase.Query("Update GALIMG.IMGCFG Set DEFAULTPATH = ?", l_Repository)
+        TestDatabase.Query("Insert Into GALIMG.IMGDOC(DOCID,DOCDESC,STOREDTYPE,GRPID) Values(80101,'NOTICE','PDF','MISCGROUP'),(80102,'LOST','PDF','MISCGROUP')")
+        TestDatabase.Query("Insert Into GALIMG.IMGGRPDOC(IMGGRPID,DOCID,LITID) Values(801,80101,0),(801,80102,0)")
         Dim l_User = TestDatabase.SignIn("MISCUSER", "MISCGROUP", 1)
         TestDatabase.Query("Insert Into GALCRT.ARYTYP Values('CM','Criminal Misdemeanor'),('CV','Civil')")
         TestDatabase.Query("Insert Into GALIMG.IMGCASE(IMGGRPID,GRPID,CASEYEAR,CASETYPE,CASESEQNUM,MISCNAME) Values(801,'MISCGROUP',0,'',0,'OLD FILES'),(802,'MISCGROUP',0,'',0,'LOOSE PAPERS'),(803,'MISCGROUP',24,'CM',15,''),(804,'OTHER',0,'',0,'OTHER PAPERS')")
@@ -29,6 +37,9 @@ Public Class MiscConvertTests
 
         Assert.Equal({"LOOSE PAPERS", "OLD FILES"}, l_Listed)
         Assert.Equal("24|CM|16|OLD FILES", TestDatabase.Scalar("Select CASEYEAR || '|' || CASETYPE || '|' || CASESEQNUM || '|' || MISCNAME As N From GALIMG.IMGCASE Where IMGGRPID = 801"))
+        ' The group's document file moved to the case's folder; 80102 has none and is skipped.
+        Assert.Equal("document", File.ReadAllText(Path.Combine(l_Repository, "MISCGROUP", "24CM16", "80101.PDF")))
+        Assert.False(File.Exists(Path.Combine(l_Repository, "MISCGROUP", "80101.PDF")))
         Assert.Equal("MISCUSER|801|24|CM|16|Converted from OLD FILES", TestDatabase.Scalar("Select USRID || '|' || IMGGRPID || '|' || CASEYEAR || '|' || CASETYPE || '|' || CASESEQNUM || '|' || EVNTDESC As N From GALIMG.IMGEVNTLOG Where ACTION = 'Case_Modified'"))
     End Sub
 

@@ -58,6 +58,17 @@ Friend Class frmMiscConvert
             Cursor = Cursors.WaitCursor
             Dim l_ImgGrpID As Integer = grd.ItemInteger(grd.Row, "IMGGRPID")
             adoIMGCASE.Connect("Update GALIMG.IMGCASE Set CASEYEAR = ?,CASETYPE = ?,CASESEQNUM = ? Where IMGGRPID = ?", txtCASEYEAR.Text, cboCASETYPE.Value, txtCASESEQNUM.Text, l_ImgGrpID)
+            ' The group's document files move from the group's folder to the case's; a missing file
+            ' is skipped.
+            adoIMGCASE.Connect("Select DOCID From GALIMG.IMGGRPDOC Where IMGGRPID = ?", l_ImgGrpID)
+            Do While adoIMGCASE.Read
+                Dim l_MiscPath As String = ImagingStorageSubs.GetDocumentLocation(adoIMGCASE.GetInteger("DOCID"), 0, "", 0, CurrentUser.GroupID)
+                If IO.File.Exists(l_MiscPath) Then
+                    Dim l_CasePath As String = ImagingStorageSubs.GetDocumentLocation(adoIMGCASE.GetInteger("DOCID"), CShort(txtCASEYEAR.Text), cboCASETYPE.Value, CInt(txtCASESEQNUM.Text), CurrentUser.GroupID)
+                    IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(l_CasePath))
+                    IO.File.Move(l_MiscPath, l_CasePath)
+                End If
+            Loop
             Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.Case_Modified, "Converted from " & grd.ItemString(grd.Row, "MISCNAME"), l_ImgGrpID, CShort(txtCASEYEAR.Text), cboCASETYPE.Value, CInt(txtCASESEQNUM.Text), grd.ItemString(grd.Row, "MISCNAME"), 0, 0)
 
             ' Convert's Enabled state marks unsaved entries for QuerySave, so it is cleared first.
