@@ -100,17 +100,26 @@ Public Class UpdateManagerTests
         Assert.Equal("1.0.1", Registry.GetGALSetting("OBVOTIX Imaging", "", "VersionString.NET", ""))
     End Sub
 
+    Private Function HoldOpen(ByVal prmName As String) As Process
+        Return Process.Start(New ProcessStartInfo("sh", "-c ""exec sleep 600 < '" & Path.Combine(m_Program, prmName) & "'""") With {.UseShellExecute = False})
+    End Function
+
     <Fact>
     Public Sub ViewLogShowsTheUpdatedFileAndTheWarningsAndSaveWritesThem()
         ' A line the update can't read ends the list with a warning; the files before it are updated.
         Latest("' IS:UpdateAvailable True", "Gamma.dll")
         Dim l_Saved As String = Path.Combine(m_Program, "saved.txt")
         Dim l_Shown As String() = Nothing
+        Dim l_ShownBefore As String() = Nothing
+        ' The log is viewed when the update asks, then once more with View Log.
         Dim l_Messages = Run(m_Exe, Sub(f)
                                         Dim l_Viewer = TryCast(f, frmLogViewer)
-                                        If l_Viewer IsNot Nothing Then
+                                        If TypeOf f Is frmStatus Then
+                                            CType(f, frmStatus).btnViewLog.PerformClick()
+                                        ElseIf l_Viewer IsNot Nothing Then
+                                            l_ShownBefore = l_Shown
                                             l_Shown = l_Viewer.lstLog.Items.Cast(Of String).ToArray
-                                            l_Viewer.btnSave.PerformClick()
+                                            If l_ShownBefore Is Nothing Then l_Viewer.btnSave.PerformClick()
                                             l_Viewer.btnExit.PerformClick()
                                         ElseIf f.Text = "Save As" Then
                                             f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = l_Saved
@@ -122,13 +131,14 @@ Public Class UpdateManagerTests
         Assert.Contains("    Alpha.dll" & vbTab & "1.0.0.0 -> " & m_NewVersion, l_Shown)
         Assert.Contains("Warnings:", l_Shown)
         Assert.Equal("Gamma.dll", l_Shown.Last)
+        Assert.Equal(l_ShownBefore, l_Shown)
         Assert.Equal(l_Shown, File.ReadAllLines(l_Saved))
     End Sub
 
     <Fact>
     Public Sub AFileHeldOpenWaitsInTheFileLocksWindowAndCancelAborts()
         Dim l_Locked As New List(Of String)
-        Using l_Holder As Process = Process.Start(New ProcessStartInfo("sh", "-c ""exec sleep 600 < '" & Path.Combine(m_Program, "Alpha.dll") & "'""") With {.UseShellExecute = False})
+        Using l_Holder As Process = HoldOpen("Alpha.dll")
             Try
                 Dim l_Messages = Run(m_Exe, Sub(f)
                                                 Dim l_Locks = TryCast(f, frmFileLocks)
@@ -145,6 +155,24 @@ Public Class UpdateManagerTests
         Assert.Equal(File.ReadAllBytes(m_Old), Installed("Alpha.dll"))
         Assert.Contains("User cancelled file lock wait... Aborting.", File.ReadAllText(m_Log))
         Assert.Equal("", Registry.GetGALSetting("OBVOTIX Imaging", "", "VersionString.NET", ""))
+    End Sub
+
+    <Fact>
+    Public Sub CancelAnsweredNoKeepsWaitingAndTheUpdateGoesOnOnceTheFileIsFree()
+        Dim l_Result As DialogResult
+        Using l_Holder As Process = HoldOpen("Alpha.dll")
+            Dim l_Messages = Run(m_Exe, Sub(f)
+                                            Dim l_Locks = TryCast(f, frmFileLocks)
+                                            If l_Locks Is Nothing Then Return
+                                            l_Locks.btnCancel.PerformClick()
+                                            l_Result = l_Locks.DialogResult
+                                            l_Holder.Kill()
+                                        End Sub, DialogResult.No)
+            Assert.Equal({"Are you sure you want to cancel the update?"}, l_Messages)
+        End Using
+        Assert.Equal(DialogResult.None, l_Result)
+        Assert.Equal(File.ReadAllBytes(m_New), Installed("Alpha.dll"))
+        Assert.Equal("1.0.1", Registry.GetGALSetting("OBVOTIX Imaging", "", "VersionString.NET", ""))
     End Sub
 
     <Fact>

@@ -6,16 +6,16 @@ Imports System.IO
 ''' </summary>
 Public Class FGIFileObject
 
-    Private ReadOnly l_Filename As String
+    Private ReadOnly Filename As String
 
     Public Sub New(prmFilename As String)
-        l_Filename = prmFilename
+        Filename = prmFilename
     End Sub
 
     ''' <summary>The value of a group's property; empty when the group or property isn't given.</summary>
     Public Function PropertyValue(prmGroup As String, prmName As String) As String
         Dim l_InGroup As Boolean
-        For Each l_Line As String In File.ReadAllLines(l_Filename)
+        For Each l_Line As String In File.ReadAllLines(Filename)
             l_Line = l_Line.Trim
             If l_Line.StartsWith("[") Then
                 l_InGroup = String.Equals(l_Line.Trim("["c, "]"c).Trim, prmGroup, StringComparison.OrdinalIgnoreCase)

@@ -5,7 +5,7 @@ Imports System.Collections.Specialized
 ''' </summary>
 Public Class FileGroup
 
-    Private ReadOnly l_FGI As FGIFileObject
+    Private ReadOnly FGI As FGIFileObject
 
     Public ReadOnly Property Name As String
 
@@ -14,12 +14,12 @@ Public Class FileGroup
 
     Public Sub New(prmName As String, prmFGI As FGIFileObject)
         Name = prmName
-        l_FGI = prmFGI
+        FGI = prmFGI
     End Sub
 
     Public ReadOnly Property Properties(prmName As String) As String
         Get
-            Return l_FGI.PropertyValue(Name, prmName)
+            Return FGI.PropertyValue(Name, prmName)
         End Get
     End Property
 
@@ -30,23 +30,23 @@ End Class
 ''' </summary>
 Public Class FileGroupCollection
 
-    Private ReadOnly l_Groups As New Dictionary(Of String, FileGroup)(StringComparer.OrdinalIgnoreCase)
-    Private ReadOnly l_FGI As FGIFileObject
+    Private ReadOnly Groups As New Dictionary(Of String, FileGroup)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly FGI As FGIFileObject
 
     Public Sub New(prmFGIFile As String)
-        l_FGI = New FGIFileObject(prmFGIFile)
+        FGI = New FGIFileObject(prmFGIFile)
     End Sub
 
     Default Public ReadOnly Property Item(prmName As String) As FileGroup
         Get
-            If Not l_Groups.ContainsKey(prmName) Then l_Groups.Add(prmName, New FileGroup(prmName, l_FGI))
-            Return l_Groups(prmName)
+            If Not Groups.ContainsKey(prmName) Then Groups.Add(prmName, New FileGroup(prmName, FGI))
+            Return Groups(prmName)
         End Get
     End Property
 
     Public ReadOnly Property Items As ICollection(Of FileGroup)
         Get
-            Return l_Groups.Values
+            Return Groups.Values
         End Get
     End Property
 

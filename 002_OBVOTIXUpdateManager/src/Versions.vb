@@ -3,30 +3,30 @@
 ''' </summary>
 Public MustInherit Class DottedVersion
 
-    Protected ReadOnly l_Parts As Integer()
+    Protected ReadOnly Parts As Integer()
 
     Protected Sub New(prmVersion As String, prmCount As Integer)
-        l_Parts = New Integer(prmCount - 1) {}
+        Parts = New Integer(prmCount - 1) {}
         If String.IsNullOrEmpty(prmVersion) Then Return
         Dim l_Given As String() = prmVersion.Trim.Split("."c, ","c)
         For i As Integer = 0 To Math.Min(prmCount, l_Given.Length) - 1
-            Integer.TryParse(l_Given(i).Trim, l_Parts(i))
+            Integer.TryParse(l_Given(i).Trim, Parts(i))
         Next
     End Sub
 
     Public ReadOnly Property IsEmpty As Boolean
         Get
-            Return l_Parts.All(Function(p) p = 0)
+            Return Parts.All(Function(p) p = 0)
         End Get
     End Property
 
     Public Overrides Function ToString() As String
-        Return String.Join(".", l_Parts)
+        Return String.Join(".", Parts)
     End Function
 
     Private Shared Function Compare(prmA As DottedVersion, prmB As DottedVersion) As Integer
-        For i As Integer = 0 To Math.Min(prmA.l_Parts.Length, prmB.l_Parts.Length) - 1
-            If prmA.l_Parts(i) <> prmB.l_Parts(i) Then Return prmA.l_Parts(i).CompareTo(prmB.l_Parts(i))
+        For i As Integer = 0 To Math.Min(prmA.Parts.Length, prmB.Parts.Length) - 1
+            If prmA.Parts(i) <> prmB.Parts(i) Then Return prmA.Parts(i).CompareTo(prmB.Parts(i))
         Next
         Return 0
     End Function
@@ -61,10 +61,10 @@ Public Class PatchVersion
 
     Public Property Major As Integer
         Get
-            Return l_Parts(0)
+            Return Parts(0)
         End Get
         Set(value As Integer)
-            l_Parts(0) = value
+            Parts(0) = value
         End Set
     End Property
 

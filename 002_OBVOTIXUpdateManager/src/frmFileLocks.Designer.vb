@@ -103,6 +103,8 @@ Partial Class frmFileLocks
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btnCancel
+        ' CancelButton gives btnCancel the DialogResult Cancel; btnCancel_Click decides instead.
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.None
         Me.ClientSize = New System.Drawing.Size(494, 228)
         Me.Controls.Add(Me.lblInfo2)
         Me.Controls.Add(Me.lblCaption)
