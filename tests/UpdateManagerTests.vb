@@ -24,7 +24,7 @@ Public Class UpdateManagerTests
         File.Copy(GetType(frmMain).Assembly.Location, m_Exe)
         File.Copy(m_Old, Path.Combine(m_Program, "Alpha.dll"))
         File.Copy(m_Old, Path.Combine(m_Program, "Beta.dll"))
-        m_Site.Add("masterlist.txt", "Alpha.dll" & vbLf & "Beta.dll" & vbLf & "Gamma.dll")
+        m_Site.Add("masterlist.txt", "Alpha.dll" & vbLf & "Beta.dll" & vbLf & "Gamma.dll" & vbLf & "jimasimagingviewer.dll")
         m_Site.Add("OBVOTIX Imaging/OBVOTIXImaging1_FGI.txt", "' IS:AppName OBVOTIX Imaging" & vbLf & "[Program Files]" & vbLf & "Target=<TARGETDIR>" & vbLf & "SelfRegistering=No")
         File.Copy(m_New, Path.Combine(m_Site.Folder, "OBVOTIX Imaging", "Alpha.dll"))
         Latest("' IS:UpdateAvailable True")
@@ -107,7 +107,9 @@ Public Class UpdateManagerTests
     <Fact>
     Public Sub ViewLogShowsTheUpdatedFileAndTheWarningsAndSaveWritesThem()
         ' A line the update can't read ends the list with a warning; the files before it are updated.
-        Latest("' IS:UpdateAvailable True", "Gamma.dll")
+        ' The COM assembly before it can't be unregistered or registered here (no RegAsm under Mono).
+        File.Copy(m_New, Path.Combine(m_Site.Folder, "OBVOTIX Imaging", "jimasimagingviewer.dll"))
+        Latest("' IS:UpdateAvailable True", String.Join(vbTab, "Program Files", "jimasimagingviewer.dll", m_NewVersion, FileLen(m_New)), "Gamma.dll")
         Dim l_Saved As String = Path.Combine(m_Program, "saved.txt")
         Dim l_Shown As String() = Nothing
         Dim l_ShownBefore As String() = Nothing
@@ -130,7 +132,9 @@ Public Class UpdateManagerTests
         Assert.StartsWith("There may be additional error messages", Assert.Single(l_Messages))
         Assert.Contains("    Alpha.dll" & vbTab & "1.0.0.0 -> " & m_NewVersion, l_Shown)
         Assert.Contains("Warnings:", l_Shown)
-        Assert.Equal("Gamma.dll", l_Shown.Last)
+        Assert.Contains("Gamma.dll", l_Shown)
+        ' Viewed twice, the failed registration is listed once.
+        Assert.Single(l_Shown.SkipWhile(Function(l) l <> "Could not register:"), Function(l) l.EndsWith("jimasimagingviewer.dll" & vbTab & m_NewVersion))
         Assert.Equal(l_ShownBefore, l_Shown)
         Assert.Equal(l_Shown, File.ReadAllLines(l_Saved))
     End Sub

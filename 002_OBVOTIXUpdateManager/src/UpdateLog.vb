@@ -19,11 +19,11 @@ Public Class UpdateLog
     End Sub
 
     Public Sub AddUnregisterFailedFile(prmText As String)
-        UnregisterFailed.Add(prmText)
+        If Not UnregisterFailed.Contains(prmText) Then UnregisterFailed.Add(prmText)
     End Sub
 
     Public Sub AddRegisterFailedFile(prmText As String)
-        RegisterFailed.Add(prmText)
+        If Not RegisterFailed.Contains(prmText) Then RegisterFailed.Add(prmText)
     End Sub
 
     ''' <summary>The log as lines separated by vbCrLf, one heading per kind of entry.</summary>
