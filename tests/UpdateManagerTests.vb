@@ -17,6 +17,8 @@ Public Class UpdateManagerTests
     Private ReadOnly m_Old As String = GetType(UpdateManagerTests).Assembly.Location
     Private ReadOnly m_New As String = GetType(Xunit.Abstractions.ITest).Assembly.Location
     Private ReadOnly m_NewVersion As String = Diagnostics.FileVersionInfo.GetVersionInfo(m_New).FileVersion
+    ' A folder whose path is shorter than the <GALCOMMONDIR> that names it.
+    Private ReadOnly m_Common As String = Path.Combine(Path.GetTempPath(), "obvc")
 
     Public Sub New()
         If Directory.Exists(m_Program) Then Directory.Delete(m_Program, True)
@@ -24,11 +26,11 @@ Public Class UpdateManagerTests
         File.Copy(GetType(frmMain).Assembly.Location, m_Exe)
         File.Copy(m_Old, Path.Combine(m_Program, "Alpha.dll"))
         File.Copy(m_Old, Path.Combine(m_Program, "Beta.dll"))
-        m_Site.Add("masterlist.txt", "Alpha.dll" & vbLf & "Beta.dll" & vbLf & "Gamma.dll" & vbLf & "jimasimagingviewer.dll")
+        m_Site.Add("masterlist.txt", "Alpha.dll" & vbLf & "Beta.dll" & vbLf & "Gamma.dll" & vbLf & "jimasimagingviewer.dll" & vbLf & "Data.DA0" & vbLf & "Epsilon.dll")
         m_Site.Add("OBVOTIX Imaging/OBVOTIXImaging1_FGI.txt", "' IS:AppName OBVOTIX Imaging" & vbLf & "[Program Files]" & vbLf & "Target=<TARGETDIR>" & vbLf & "SelfRegistering=No")
         File.Copy(m_New, Path.Combine(m_Site.Folder, "OBVOTIX Imaging", "Alpha.dll"))
         Latest("' IS:UpdateAvailable True")
-        Registry.SaveGALSetting("OBVOTIX", "", "OBVOTIXUpdateURL.NET", m_Site.Address & "/update")
+        Registry.SaveGALSetting("OBVOTIX", "", "OBVOTIXUpdateURL.NET", "http://" & m_Site.Address & "/update")
         Registry.SaveGALSetting(Updater.SettingsName, "", "InternetCheckHost", m_Site.Address)
         Registry.SaveGALSetting("OBVOTIX Imaging", "", "VersionString.NET", "")
     End Sub
@@ -84,10 +86,16 @@ Public Class UpdateManagerTests
     <Fact>
     Public Sub UpdateReplacesTheNewerFileAfterASizeCheckAndKeepsTheVersion()
         m_Site.ShortOnce.Add("Alpha.dll")
+        ' A second group goes to the folder that its target's variable names.
+        Registry.SaveGALSetting("", "", "CommonFilesPath", m_Common)
+        m_Site.Add("OBVOTIX Imaging/OBVOTIXImaging1_FGI.txt", "' IS:AppName OBVOTIX Imaging" & vbLf & "[Program Files]" & vbLf & "Target=<TARGETDIR>" & vbLf & "SelfRegistering=No" & vbLf & "[Common]" & vbLf & "Target=<GALCOMMONDIR>" & vbLf & "SelfRegistering=No")
+        File.Copy(m_New, Path.Combine(m_Site.Folder, "OBVOTIX Imaging", "Epsilon.dll"))
+        Latest("' IS:UpdateAvailable True", String.Join(vbTab, "Common", "Epsilon.dll", m_NewVersion, FileLen(m_New)))
         Assert.Empty(Run(m_Exe, Nothing))
 
         Assert.Equal(File.ReadAllBytes(m_New), Installed("Alpha.dll"))
         Assert.Equal(File.ReadAllBytes(m_Old), Installed("Beta.dll"))
+        Assert.Equal(File.ReadAllBytes(m_New), File.ReadAllBytes(Path.Combine(m_Common, "Epsilon.dll")))
         ' The first copy came short: it was fetched again. Files the site holds the same or
         ' doesn't control are not fetched.
         Assert.Equal(2, m_Site.Requests.Where(Function(r) r = "Alpha.dll").Count)
@@ -105,18 +113,18 @@ Public Class UpdateManagerTests
     End Function
 
     <Fact>
-    Public Sub ViewLogShowsTheUpdatedFileAndTheWarningsAndSaveWritesThem()
-        ' A line the update can't read ends the list with a warning; the files before it are updated.
-        ' The COM assembly before it can't be unregistered or registered here (no RegAsm under Mono).
+    Public Sub ViewLogShowsTheUpdatedFileAndTheFailedRegistrationAndSaveWritesThem()
+        ' The COM assembly can't be unregistered or registered here (no RegAsm under Mono).
         File.Copy(m_New, Path.Combine(m_Site.Folder, "OBVOTIX Imaging", "jimasimagingviewer.dll"))
-        Latest("' IS:UpdateAvailable True", String.Join(vbTab, "Program Files", "jimasimagingviewer.dll", m_NewVersion, FileLen(m_New)), "Gamma.dll")
+        Latest("' IS:UpdateAvailable True", String.Join(vbTab, "Program Files", "jimasimagingviewer.dll", m_NewVersion, FileLen(m_New)))
         Dim l_Saved As String = Path.Combine(m_Program, "saved.txt")
         Dim l_Shown As String() = Nothing
         Dim l_ShownBefore As String() = Nothing
-        ' The log is viewed when the update asks, then once more with View Log.
+        ' The log is viewed twice with View Log.
         Dim l_Messages = Run(m_Exe, Sub(f)
                                         Dim l_Viewer = TryCast(f, frmLogViewer)
                                         If TypeOf f Is frmStatus Then
+                                            CType(f, frmStatus).btnViewLog.PerformClick()
                                             CType(f, frmStatus).btnViewLog.PerformClick()
                                         ElseIf l_Viewer IsNot Nothing Then
                                             l_ShownBefore = l_Shown
@@ -127,12 +135,10 @@ Public Class UpdateManagerTests
                                             f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = l_Saved
                                             f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
                                         End If
-                                    End Sub, DialogResult.Yes)
+                                    End Sub)
 
-        Assert.StartsWith("There may be additional error messages", Assert.Single(l_Messages))
+        Assert.Empty(l_Messages)
         Assert.Contains("    Alpha.dll" & vbTab & "1.0.0.0 -> " & m_NewVersion, l_Shown)
-        Assert.Contains("Warnings:", l_Shown)
-        Assert.Contains("Gamma.dll", l_Shown)
         ' Viewed twice, the failed registration is listed once.
         Assert.Single(l_Shown.SkipWhile(Function(l) l <> "Could not register:"), Function(l) l.EndsWith("jimasimagingviewer.dll" & vbTab & m_NewVersion))
         Assert.Equal(l_ShownBefore, l_Shown)
@@ -141,6 +147,10 @@ Public Class UpdateManagerTests
 
     <Fact>
     Public Sub AFileHeldOpenWaitsInTheFileLocksWindowAndCancelAborts()
+        ' A .DA0 file is always updated, but only as the other files are.
+        File.Copy(m_Old, Path.Combine(m_Program, "Data.DA0"))
+        File.Copy(m_New, Path.Combine(m_Site.Folder, "OBVOTIX Imaging", "Data.DA0"))
+        Latest("' IS:UpdateAvailable True", String.Join(vbTab, "Program Files", "Data.DA0", m_NewVersion, FileLen(m_New)))
         Dim l_Locked As New List(Of String)
         Using l_Holder As Process = HoldOpen("Alpha.dll")
             Try
@@ -157,6 +167,7 @@ Public Class UpdateManagerTests
             End Try
         End Using
         Assert.Equal(File.ReadAllBytes(m_Old), Installed("Alpha.dll"))
+        Assert.Equal(File.ReadAllBytes(m_Old), Installed("Data.DA0"))
         Assert.Contains("User cancelled file lock wait... Aborting.", File.ReadAllText(m_Log))
         Assert.Equal("", Registry.GetGALSetting("OBVOTIX Imaging", "", "VersionString.NET", ""))
     End Sub
@@ -181,10 +192,18 @@ Public Class UpdateManagerTests
 
     <Fact>
     Public Sub SiteMarkedDownAbortsWhenTheCountyIsNotWhitelisted()
-        TestDatabase.Query("Update GALCRT.ARYSFT Set SFTCO = ?", "Adams")
+        ' Only a whole line names the county.
+        TestDatabase.Query("Update GALCRT.ARYSFT Set SFTCO = ?", "Clay")
         m_Site.Add("no.html", "")
-        m_Site.Add("wlist.txt", "BROWN COUNTY")
+        m_Site.Add("wlist.txt", "BROWN" & vbLf & "CLAYTON")
         Assert.Equal({"Sorry, but the JIMS Update site is temporarily unavailable.  Please try again later."}, Run(m_Exe, Nothing))
+        Assert.DoesNotContain("OBVOTIXImaging1_Latest.txt", m_Site.Requests)
+    End Sub
+
+    <Fact>
+    Public Sub ASiteSetWithoutItsSchemeIsAskedOverHttps()
+        Registry.SaveGALSetting("OBVOTIX", "", "OBVOTIXUpdateURL.NET", m_Site.Address & "/update")
+        Assert.Equal({"There are no updates available at this time." & vbCrLf & vbCrLf & "Could not retrieve file: https://" & m_Site.Address & "/update/OBVOTIX Imaging/OBVOTIXImaging1_Latest.txt"}, Run(m_Exe, Nothing))
         Assert.DoesNotContain("OBVOTIXImaging1_Latest.txt", m_Site.Requests)
     End Sub
 
@@ -208,7 +227,35 @@ Public Class UpdateManagerTests
     End Sub
 
     <Fact>
+    Public Sub AnErrorInTheWindowIsReportedAndTheProgramEnds()
+        ' The window's next painting fails once.
+        Dim l_Failed As Boolean
+        Dim l_Messages = Run(m_Exe, Sub(f)
+                                        AddHandler f.Paint, Sub()
+                                                                If l_Failed Then Return
+                                                                l_Failed = True
+                                                                Throw New InvalidOperationException("Broken")
+                                                            End Sub
+                                        f.Refresh()
+                                    End Sub)
+        Assert.Equal("An unexpected error occurred:" & vbCrLf & vbCrLf & "Broken", l_Messages.First)
+    End Sub
+
+    <Fact>
     Public Sub LatestFileCanStopTheUpdateWithItsMessage()
+        ' A line that can't be read stops the update, and View Log shows it.
+        Dim l_Shown As String() = Nothing
+        Latest("' IS:UpdateAvailable True", "Gamma.dll")
+        Assert.Equal({"There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  " & vbCrLf & "Gamma.dll"},
+                     Run(m_Exe, Sub(f)
+                                    If TypeOf f Is frmStatus Then CType(f, frmStatus).btnViewLog.PerformClick() : Return
+                                    l_Shown = CType(f, frmLogViewer).lstLog.Items.Cast(Of String).ToArray
+                                    f.Close()
+                                End Sub))
+        Assert.Contains("Warnings:", l_Shown)
+        Assert.Contains("Gamma.dll", l_Shown)
+        Assert.Equal("", Registry.GetGALSetting("OBVOTIX Imaging", "", "VersionString.NET", ""))
+
         Latest("' IS:UpdateAvailable False" & vbCrLf & "' IS:CustomMessage Back on Monday.")
         Assert.Equal({"Sorry, but updates for this product are temporarily disabled." & vbCrLf & vbCrLf & "Back on Monday."}, Run(m_Exe, Nothing))
 
@@ -235,6 +282,8 @@ Public Class UpdateManagerTests
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Site.Dispose()
         TestDatabase.Query("Update GALCRT.ARYSFT Set SFTCO = ''")
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\Talrazo Associates, Ltd").DeleteValue("CommonFilesPath", False)
+        If Directory.Exists(m_Common) Then Directory.Delete(m_Common, True)
     End Sub
 
     ''' <summary>

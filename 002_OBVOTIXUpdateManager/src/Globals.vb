@@ -26,7 +26,7 @@ Module Globals
     Public AppUpdateURL As String   'The subfolder for the given application
 
     Private Const DefaultURL As String = "www.updates.example/jims_update/dotNET4"
-    Private Const JIMSUpdateProtocol As String = "http://"
+    Private Const JIMSUpdateProtocol As String = "https://"
 
     Public Const UpdateDownFile As String = "no.html"
     Public Const WhitelistFile As String = "wlist.txt"
@@ -55,6 +55,7 @@ Module Globals
 
         'Strip off all spaces for strings containing names => "server" names
         AppProductName = FileVersionInfo.GetVersionInfo(AppEXEPath).ProductName
+        If String.IsNullOrEmpty(AppProductName) Then Throw New ParseException("The given file has no product name.")
         AppName = AppProductName.Replace(" ", String.Empty)
 
         AppVersion = New PatchVersion(Registry.GetGALSetting(AppProductName, String.Empty, "VersionString.NET", ""))
@@ -70,7 +71,7 @@ Module Globals
         MainUpdateURL = Registry.GetGALSetting(Path.GetFileNameWithoutExtension(AppEXEPath), "", "OBVOTIXUpdateURL.NET", DefaultURL)
         If MainUpdateURL.Contains("\") Then MainUpdateURL = Replace(MainUpdateURL, "\", "/")
         If Not MainUpdateURL.EndsWith("/") Then MainUpdateURL += "/"
-        MainUpdateURL = JIMSUpdateProtocol + MainUpdateURL
+        If Not MainUpdateURL.Contains("://") Then MainUpdateURL = JIMSUpdateProtocol + MainUpdateURL
 
         AppUpdateURL = MainUpdateURL + AppProductName.Replace("/", "") + "/"
 

@@ -49,7 +49,8 @@ Module Main
         RemoveHandler Application.ThreadException, AddressOf Application_ThreadException
         RemoveHandler ErrorHandler.BeforeEmailSend, AddressOf ErrorHandler_BeforeEmailSend
 
-        ApplicationMutex.ReleaseMutex()
+        If ApplicationMutex IsNot Nothing Then ApplicationMutex.ReleaseMutex()
+        ApplicationMutex = Nothing
         Application.Exit()
     End Sub
 

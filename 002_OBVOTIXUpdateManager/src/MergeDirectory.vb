@@ -23,7 +23,7 @@ Module MergeDirectory
                 PrevPath = Path.Combine(DestPath, d.Name)
                 If Not Directory.Exists(PrevPath) Then Directory.CreateDirectory(PrevPath)
 
-                MergeDirectories(d.FullName, PrevPath)
+                MergeDirectories(d.FullName, PrevPath, Overwrite)
             Next
 
             src.Delete()

@@ -35,16 +35,17 @@ Public Module RegSvr32
     End Function
 
     Private Function RegServerEXE(ByVal Filename As String, ByVal MethodName As String) As Boolean
-        Dim RegServerProcess As New Process
-        With RegServerProcess
-            .StartInfo.FileName = Filename
-            .StartInfo.Verb = "open"
-            .StartInfo.Arguments = MethodName
-            .Start()
-            .WaitForExit()
+        Using RegServerProcess As New Process
+            With RegServerProcess
+                .StartInfo.FileName = Filename
+                .StartInfo.Verb = "open"
+                .StartInfo.Arguments = MethodName
+                .Start()
+                .WaitForExit()
 
-            Return .ExitCode = 0
-        End With
+                Return .ExitCode = 0
+            End With
+        End Using
     End Function
 
     Public Function RegServer(ByVal Filename As String) As Boolean

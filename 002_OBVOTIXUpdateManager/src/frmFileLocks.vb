@@ -66,7 +66,7 @@ Public Class frmFileLocks
     Private Sub TimerBackgroundWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles TimerBackgroundWorker.DoWork
         ' Runs on the worker thread; it stops once FormClosing requests cancellation or sets the
         ' worker to Nothing, or when no lock is left.
-        While TimerBackgroundWorker IsNot Nothing AndAlso Not TimerBackgroundWorker.CancellationPending
+        While TimerBackgroundWorker IsNot Nothing AndAlso Not CType(sender, BackgroundWorker).CancellationPending
             Me.RefreshLocks(False)
             If Me.LockCount = 0 Then
                 Me.DialogResult = Windows.Forms.DialogResult.OK

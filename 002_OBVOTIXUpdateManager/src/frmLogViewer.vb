@@ -36,6 +36,7 @@ Public Class frmLogViewer
             lstLog.SelectedIndex = lstLog.Items.Count - 1
         Next
 
+        g.Dispose()
         lstLog.SelectedIndex = 0
         lstLog.HorizontalExtent = i
 

@@ -134,14 +134,14 @@ Public Class frmStatus
     End Sub
 
     Private Function IsCountyListedInFile(Filename As String) As Boolean
-        Dim CountyName As String = New IMGARYSFT().CountyName.ToUpper
+        Dim CountyName As String = New IMGARYSFT().CountyName.Trim.ToUpper
         Dim DownloadedList As String = Path.Combine(Globals.TempPath, Filename)
 
         If DL.DownloadAsText(Globals.MainUpdateURL & Filename, DownloadedList) Then
             Using sr As New StreamReader(New FileStream(DownloadedList, FileMode.Open, FileAccess.Read))
                 While Not sr.EndOfStream
                     Dim tmp As String = sr.ReadLine.ToUpper
-                    If tmp.Contains(CountyName) Then Return True
+                    If tmp.Trim = CountyName Then Return True
                 End While
             End Using
         End If
@@ -151,7 +151,7 @@ Public Class frmStatus
             Using sr As New StreamReader(New FileStream(DownloadedList, FileMode.Open, FileAccess.Read))
                 While Not sr.EndOfStream
                     Dim tmp As String = sr.ReadLine.ToUpper
-                    If tmp.Contains(CountyName) Then Return True
+                    If tmp.Trim = CountyName Then Return True
                 End While
             End Using
         End If
@@ -275,6 +275,7 @@ Public Class frmStatus
                 End Using
             Catch ex As Exception
                 Errors.Add("There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  " & vbNewLine & Line)
+                Throw New GALException("There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  " & vbNewLine & Line)
             End Try
         End If
     End Sub
@@ -357,8 +358,8 @@ Public Class frmStatus
 
             If ServerFile.Name.ToUpper.Contains(".DA0") Then
                 'Due to some compression issues, this file won't pass properly.  Force an update.
-                DL.DownloadAsBinary(Globals.AppUpdateURL + ServerFile.Name, LocalFilename)
-                CompareVersions = False
+                DL.DownloadAsBinary(Globals.AppUpdateURL + ServerFile.Name, Path.Combine(Globals.TempPath, ServerFile.Name))
+                CompareVersions = True
             ElseIf ServerFile.Version.IsEmpty Then
                 'The file has no version #.  Compare file sizes.
                 Dim tmp As String = "File does not contain version information.  Comparing file size." & vbNewLine
@@ -389,7 +390,7 @@ Public Class frmStatus
             gTarget = tmpTarget.IndexOf(">", gIndex)
             tmpVariable = tmpTarget.Substring(gIndex, gTarget - gIndex + 1)
             tmpTarget = tmpTarget.Replace(tmpVariable, InstallShieldVariables.GetInstallShieldDirectoryVariable(tmpVariable, Path.Combine(Globals.TempPath, Globals.FGIFile)))
-            gIndex = tmpTarget.IndexOf("<", gTarget)
+            gIndex = tmpTarget.IndexOf("<", gIndex)
         End While
 
         Return tmpTarget
@@ -547,9 +548,11 @@ Public Class frmStatus
                 Me.EventLog.Add("Had file locks... waiting for close.")
                 If FLW.ShowDialog(Me) = DialogResult.Cancel Then
                     Me.EventLog.Add("User cancelled file lock wait... Aborting.")
+                    FLW.Dispose()
                     Return True
                 Else
                     Me.EventLog.Add("All file locks were released.")
+                    FLW.Dispose()
                 End If
             Else
                 FLW.Dispose()

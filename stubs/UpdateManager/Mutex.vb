@@ -21,13 +21,16 @@ Namespace Global.OBVOTIX.UpdateManager
                 l_File.Lock(0, 1)
                 Return True
             Catch ex As IOException
-                ReleaseMutex()
+                If l_File IsNot Nothing Then l_File.Dispose()
+                l_File = Nothing
                 Return False
             End Try
         End Function
 
+        ''' <summary>As the framework's, throws when the lock is not held.</summary>
         Public Sub ReleaseMutex()
-            If l_File IsNot Nothing Then l_File.Dispose()
+            If l_File Is Nothing Then Throw New ApplicationException("Object synchronization method was called from an unsynchronized block of code.")
+            l_File.Dispose()
             l_File = Nothing
         End Sub
 
