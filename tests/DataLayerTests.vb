@@ -9,6 +9,11 @@ Public Class DataLayerTests
             Dim l_First As Integer = l_Sequence.GetNextSequence("FLDRID")
             Assert.Equal(l_First + 1, l_Sequence.GetNextSequence("FLDRID"))
             Assert.Equal(0, l_Sequence.GetNextSequence("NOSUCHSEQ"))
+            ' A sequence with no number yet starts at 1 and goes on.
+            TestDatabase.Query("Delete From GALIMG.IMGSEQ Where SEQID = 'NULLSEQ'")
+            TestDatabase.Query("Insert Into GALIMG.IMGSEQ(SEQID) Values('NULLSEQ')")
+            Assert.Equal(1, l_Sequence.GetNextSequence("NULLSEQ"))
+            Assert.Equal(2, l_Sequence.GetNextSequence("NULLSEQ"))
         End Using
     End Sub
 
@@ -36,6 +41,13 @@ Public Class DataLayerTests
             Assert.Equal("N", l_Doc.Deleted)
             Assert.Equal("CLERK", l_Doc.CreatedUserID)
         End Using
+
+        ' A copy keeps the document's created date and time.
+        TestDatabase.Query("Update GALIMG.IMGDOC Set CREATEDDATE = 20240517, CREATEDTIME = 1435 Where DOCID = ?", l_DocID)
+        Using l_Doc As New IMGDOC(l_DocID)
+            l_DocID = l_Doc.GetNewDocID(True)
+        End Using
+        Assert.Equal("20240517 1435", TestDatabase.Scalar("Select CREATEDDATE||' '||CREATEDTIME As N From GALIMG.IMGDOC Where DOCID = ?", l_DocID))
     End Sub
 
     <Fact>

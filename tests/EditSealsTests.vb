@@ -30,6 +30,7 @@ Public Class EditSealsTests
     Public Sub ASealIsAddedReplacedAndDeleted()
         TestDatabase.SignIn("SEALUSER", "CIRCUIT CLERK", 1)
         TestDatabase.Query("Delete From GALGEN.GENSEAL")
+        Array.ForEach(Directory.GetFiles(Path.GetTempPath, "JITemp*.tmp"), AddressOf File.Delete)
         Dim l_First As String = SealFile("seal1.png", 250, 250, Drawing.Imaging.ImageFormat.Png)
         Dim l_Second As String = SealFile("seal2.gif", 40, 30, Drawing.Imaging.ImageFormat.Gif)
         Dim l_Shown As Size, l_DeleteEnabled As Boolean
@@ -52,6 +53,15 @@ Public Class EditSealsTests
         Assert.Equal(New Size(250, 250), l_Shown)
         Assert.Equal({"Circuit Court Seal", File.ReadAllBytes(l_Second)}, StoredSeal())
         Assert.Equal(1, TestDatabase.Scalar("Select count(*) As N From GALGEN.GENSEAL"))
+
+        ' The description alone can be changed; the stored image's temp file is not left behind.
+        ShowSeals(Sub(f)
+                      f.txtDescription.Text = "Court Seal"
+                      f.btnSave.PerformClick()
+                      f.Close()
+                  End Sub)
+        Assert.Equal({"Court Seal", File.ReadAllBytes(l_Second)}, StoredSeal())
+        Assert.Empty(Directory.GetFiles(Path.GetTempPath, "JITemp*.tmp"))
 
         ShowSeals(Sub(f) f.btnDelete.PerformClick())
         Assert.Null(StoredSeal())

@@ -27,7 +27,10 @@ Public Class LogInTests
         Assert.True(LogIn.LogIntoImaging(Nothing, "ACCESS", False, True))
         Assert.False(File.Exists(FileHandling.GetConfigFilePath()))
         Registry.SaveGALSetting("Program Options", "", "IMGAccess", "Y")
-        Assert.True(LogIn.LogIntoImaging(Nothing, "ACCESS", False, True))
+        ' The caller's database is the one opened.
+        Dim l_Database As Database = Nothing
+        Assert.True(LogIn.LogIntoImaging(l_Database, "ACCESS", False, True))
+        Assert.Same(Database.Active, l_Database)
         Assert.True(File.Exists(FileHandling.GetConfigFilePath()))
     End Sub
 

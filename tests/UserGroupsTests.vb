@@ -68,7 +68,23 @@ Public Class UserGroupsTests
         Assert.Equal("1 Administrator|2 View Only|3 Scan|4 Edit|5 Rule 5|6 Rule 6|8 Rule 8|14 Rule 14|23 E-File|15 Access Annotations|16 Document Queue|17 Rule 17|9 Rule 9|10 Rule 10|11 Rule 11|12 Rule 12|13 Rule 13|19 Rule 19|22 Rule 22|24 Rule 24|18 View Impounded|20 View Confidential|21 View Sealed", String.Join("|", l_RuleCols))
         Assert.Equal("ADMINISTRATOR UGRP,CLERKS UGRP,READERS UGRP2,VIEW ONLY UGRP,WRITERS UGRP", TestDatabase.Scalar("Select string_agg(USRGRPID||' '||GRPID, ',' Order By USRGRPID) As N From GALIMG.IMGUSRGRP Where GRPID In ('UGRP','UGRP2')"))
         Assert.Equal("CLERKS 3,CLERKS 4,WRITERS 4", TestDatabase.Scalar("Select string_agg(USRGRPID||' '||RULID, ',' Order By USRGRPID, RULID) As N From GALIMG.IMGUSRGRPRUL Where GRPID = 'UGRP' And USRGRPID In ('CLERKS','WRITERS')"))
-        Assert.Equal("User_Group_Added CLERKS,User_Group_Deleted EMPTY,User_Group_Modified READERS,User_Group_Modified WRITERS", TestDatabase.Scalar("Select string_agg(ACTION||' '||EVNTDESC, ',' Order By ACTION, EVNTDESC) As N From GALIMG.IMGEVNTLOG Where USRID = 'GAL' And EVNTDESC In ('CLERKS','EMPTY','READERS','WRITERS')"))
+        Assert.Equal("User_Group_Added CLERKS,User_Group_Deleted EMPTY,User_Group_Modified READERS,User_Group_Modified WRITERS", TestDatabase.Scalar("Select string_agg(ACTION||' '||EVNTDESC, ',' Order By ACTION, EVNTDESC) As N From GALIMG.IMGEVNTLOG Where USRID = 'GAL' And EVNTDESC In ('ADMINISTRATOR','CLERKS','EMPTY','READERS','VIEW ONLY','WRITERS')"))
+    End Sub
+
+    <Fact>
+    Public Sub GroupsOfOneNameInTwoImagingGroupsHaveARowEach()
+        TestDatabase.Query("Delete From GALIMG.IMGUSRGRP")
+        TestDatabase.Query("Delete From GALIMG.IMGUSRGRPRUL")
+        MakeGroups({"READERS", "UGRP", 2, 3}, {"READERS", "UGRP2", 2, 4})
+        Dim l_Rows As String() = Nothing
+        Using l_Main As New frmMain(), l_Answerer As New Answerer(Sub(f As frmUserGroups)
+                                                                     l_Rows = Enumerable.Range(1, f.grd.Rows.Count - 2).Select(Function(r) f.grd.ItemString(r, "USRGRPID") & " " & f.grd.ItemString(r, "GRPID")).ToArray
+                                                                     f.Close()
+                                                                 End Sub)
+            l_Main.CurrentUser = TestDatabase.SignIn("GAL", "UGRP", 1)
+            l_Main.mnuUserGroups.PerformClick()
+        End Using
+        Assert.Equal({"READERS UGRP", "READERS UGRP2"}, l_Rows)
     End Sub
 
     <Fact>
@@ -111,6 +127,25 @@ Public Class UserGroupsTests
                                               End Sub, DialogResult.No)
         Assert.Equal({"Adoption Y", "Custody N"}, l_Listed)
         Assert.Equal("2 102 CIRCUIT CLERK UGRP READERS", TestDatabase.Scalar("Select string_agg(IMGFCID||' '||EVTCOD||' '||OWNERGRPID||' '||GRPID||' '||USRGRPID, ',') As N From GALIMG.IMGFCSEC"))
+
+        ' A group that sees every secure kind has no type to override.
+        l_Listed = Nothing
+        OpenGroups("CCUSER", "CIRCUIT CLERK", Sub(f)
+                                                  If TypeOf f Is frmFilingTypes Then
+                                                      l_Listed = Enumerable.Range(1, CType(f, frmFilingTypes).grd.Rows.Count - 1).Select(Function(r) CType(f, frmFilingTypes).grd.ItemString(r, "FCDESC")).ToArray
+                                                      f.Close()
+                                                      Return
+                                                  End If
+                                                  Dim l_Form As frmUserGroups = f
+                                                  Dim l_Row As Integer = l_Form.grd.FindRow("READERS", "USRGRPID")
+                                                  For l_Col As Integer = l_Form.grd.Cols.Count - 3 To l_Form.grd.Cols.Count - 1
+                                                      UserEdit(l_Form.grd, l_Row, l_Col)
+                                                  Next
+                                                  l_Form.grd.Row = l_Row
+                                                  l_Form.mnuPopUpFilingType.PerformClick()
+                                                  l_Form.Close()
+                                              End Sub, DialogResult.No)
+        Assert.Empty(l_Listed)
     End Sub
 
 End Class

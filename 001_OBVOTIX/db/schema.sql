@@ -56,7 +56,7 @@ CREATE TABLE galimg.imglit (
 CREATE TABLE galimg.imgfldr (
   fldrid integer, fldrdesc varchar(50), secured varchar(1), createddate integer,
   createdtime smallint, createdusrid varchar(10), moddate integer, modtime smallint,
-  modusrid varchar(10), imggrpid integer, litid integer);
+  modusrid varchar(10));
 
 CREATE TABLE galimg.imggrpfldr (imggrpid integer, fldrid integer, litid integer);
 

@@ -167,12 +167,14 @@ Module ErrorLog
 				DeleteFile(filename)
 				DeleteFile(captureFile)
 			Catch ex As Exception
+				mail.Dispose()
 				If ImageDiagnostic Then
 					MsgBox("Error sending email - a diagnostic file, " & filename & " has been saved to your desktop, along with an image of the crashed application, " & captureFile & "." & vbNewLine & "Please e-mail them to support@vendor.example.", MsgBoxStyle.Critical, "PCJIMS Imaging - I/O Error")
 				Else
 					MsgBox("Error sending email - a diagnostic file, " & filename & " has been saved to your desktop." & vbNewLine & "Please e-mail it to support@vendor.example.", MsgBoxStyle.Critical, "PCJIMS Imaging - I/O Error")
 				End If
 			End Try
+			mailClient.Dispose()
 			mailClient = Nothing
 		Else
 			If ImageDiagnostic Then

@@ -62,14 +62,15 @@ Module FileHandling
 
 	''' <summary>
 	''' Ext must include the dot, and the comparison is case-sensitive, so "a.TIF" with ".tif"
-	''' is still renamed. An existing file with the new name is deleted first.
+	''' is still renamed. An existing file with the new name is deleted first, unless the names
+	''' differ only in case, where on a case-insensitive file system that file is this one.
 	''' </summary>
 	Public Function ChangeFileExtension(ByVal FilePath As String, ByVal Ext As String) As String
 		'Change the extension and delete the original file
 		If Not Path.GetExtension(FilePath) = Ext Then
 			Dim strFileNameNoExt As String = Path.GetFileNameWithoutExtension(FilePath)
 			Dim strPath As String = My.Computer.FileSystem.GetParentPath(FilePath)
-			If My.Computer.FileSystem.FileExists(strPath & "\" & strFileNameNoExt & Ext) Then
+			If My.Computer.FileSystem.FileExists(strPath & "\" & strFileNameNoExt & Ext) AndAlso Not String.Equals(Path.GetExtension(FilePath), Ext, StringComparison.OrdinalIgnoreCase) Then
 				My.Computer.FileSystem.DeleteFile(strPath & "\" & strFileNameNoExt & Ext)
 			End If
 			My.Computer.FileSystem.RenameFile(FilePath, strFileNameNoExt & Ext)

@@ -427,12 +427,11 @@ Friend Class IMGDOC
             Do While Not blnDone
                 Try
                     intDocID = .GetNextSequence("DOCID")
-                    ' With CopyDoc, the created date and time already on the object are used
-                    ' instead of the current moment. CreatedTime must then be numeric text within
-                    ' Short range, or CShort throws.
+                    ' With CopyDoc, the created date and time already on the object (as loaded,
+                    ' yyyyMMdd and HHmm) are used instead of the current moment.
                     If CopyDoc Then
-                        SaveDate = propCreatedDate.ToString
-                        SaveTime = CShort(propCreatedTime)
+                        SaveDate = propCreateDateAsInteger.ToString
+                        SaveTime = propCreateTimeAsShort
                     Else
                         UpdateSaveDateTimeVars()
                     End If
@@ -455,14 +454,15 @@ Friend Class IMGDOC
                     blnDone = True
                 Catch ex As Exception
                     ErrCount += 1
-                    ' Stops trying once ErrCount reaches 21.
+                    ' Stops trying once ErrCount reaches 21, and then throws below.
                     If ErrCount > 20 Then Exit Do
                     intDocID = .GetNextSequence("DOCID")
                 End Try
             Loop
             adoIMGDOC.ActiveDatabase.ErrorHandling = OBVOTIX.Connection.Database.ErrorHandlingOption.None
-            propDocID = intDocID
             .Dispose()
+            If Not blnDone Then Throw New InvalidOperationException("No new DOCID could be reserved.")
+            propDocID = intDocID
         End With
         Return intDocID
     End Function

@@ -209,7 +209,7 @@ Friend Class IMGFLDR : Implements IDisposable
     Public Sub LoadFolderComboLit(ByVal cbo As System.Windows.Forms.ComboBox, prmImgGrpID As Integer, prmLitigantID As Integer)
         ' Items are appended and the combo box is not cleared, so calling this twice lists each
         ' folder twice.
-        adoIMGFLDR.Connect("Select FLDRDESC From GALIMG.IMGFLDR Where IMGGRPID = ? and LITID = ?", prmImgGrpID, prmLitigantID)
+        adoIMGFLDR.Connect("Select IF.FLDRDESC From GALIMG.IMGFLDR as IF JOIN GALIMG.IMGGRPFLDR as IGF on IGF.FLDRID = IF.FLDRID Where IGF.IMGGRPID = ? and IGF.LITID = ?", prmImgGrpID, prmLitigantID)
 
         While adoIMGFLDR.Read
             cbo.Items.Add(adoIMGFLDR.GetString("FLDRDESC"))

@@ -10,7 +10,7 @@ Class IMGSEQ
 
 	''' <summary>
 	''' Reads SEQNUM under FOR UPDATE, adds one and writes it back. A NULL SEQNUM is read as 0,
-	''' so it yields 1. When no SEQID row exists, the function returns 0 and writes nothing.
+	''' so it yields and stores 1. When no SEQID row exists, the function returns 0 and writes nothing.
 	''' </summary>
 	Public Function GetNextSequence(ByVal prmSequence As String) As Integer
 		adoIMGSEQ.Connect("Select IfNull(SEQNUM,0) As MAXKEYNUM From " &
@@ -21,7 +21,7 @@ Class IMGSEQ
 			GetNextSequence = LastKeyNum + 1
 			' Example: SEQNUM 41 returns 42 and stores 42, only where SEQNUM still equals 41.
 			adoIMGSEQ.Connect("Update GALIMG.IMGSEQ set SEQNUM = ?" &
-			  " Where SEQID = ? and SEQNUM = ?", GetNextSequence, _
+			  " Where SEQID = ? and IfNull(SEQNUM,0) = ?", GetNextSequence, _
 			  prmSequence, LastKeyNum)
 		End If
 	End Function

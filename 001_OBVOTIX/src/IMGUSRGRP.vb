@@ -11,12 +11,16 @@ Friend Class IMGUSRGRP
 
     Private propUserGroupID As String
     Private propGroupID As String
+    ' The row's key: the first values set, until Update moves it to the new ones.
+    Private keyUserGroupID As String
+    Private keyGroupID As String
 
     Public Property UserGroupID() As String
         Get
             Return propUserGroupID
         End Get
         Set(value As String)
+            If keyUserGroupID Is Nothing Then keyUserGroupID = value
             propUserGroupID = value
         End Set
     End Property
@@ -26,6 +30,7 @@ Friend Class IMGUSRGRP
             Return propGroupID
         End Get
         Set(value As String)
+            If keyGroupID Is Nothing Then keyGroupID = value
             propGroupID = value
         End Set
     End Property
@@ -60,7 +65,9 @@ Friend Class IMGUSRGRP
     End Sub
 
     Public Sub Update()
-        adoIMGUSRGRP.Connect(jmSQLUpdateIMGUSRGRP, propUserGroupID, propGroupID, propUserGroupID, propGroupID)
+        adoIMGUSRGRP.Connect(jmSQLUpdateIMGUSRGRP, propUserGroupID, propGroupID, keyUserGroupID, keyGroupID)
+        keyUserGroupID = propUserGroupID
+        keyGroupID = propGroupID
     End Sub
 
     Public Sub Update(ByVal prmUserGroup As String, ByVal prmImagingGroup As String, ByVal prmOldUserGroup As String, ByVal prmOldImagingGroup As String)

@@ -106,9 +106,8 @@ Module ImagingFunctions
         Dim lVer As String() = Registry.GetGALSetting("OBVOTIX Imaging", "", "VersionString.NET", "").Split(CChar("."))
         ' With no local version recorded, the split yields one empty part and the check passes.
         If Not String.IsNullOrEmpty(lVer(0)) Then
-            ' Each part is compared on its own against the server's matching part, and any single
-            ' lower part rejects the local version.
-            If CShort(lVer(0)) < CShort(cVer(0)) OrElse CShort(lVer(1)) < CShort(cVer(1)) OrElse CShort(lVer(2)) < CShort(cVer(2)) Then
+            ' The parts are compared in order, and a lower local version is rejected.
+            If New Version(CShort(lVer(0)), CShort(lVer(1)), CShort(lVer(2))) < New Version(CShort(cVer(0)), CShort(cVer(1)), CShort(cVer(2))) Then
                 Return False
             Else
                 Return True
@@ -179,6 +178,7 @@ Module ImagingFunctions
                         dr.Read()
 
                         If dr.GetString("SUBIMP") <> "N" Then
+                            dr.Dispose()
                             Return True
                         End If
                     End If
@@ -441,6 +441,7 @@ Module ImagingFunctions
                 rtn = True
             End If
         End If
+        drview.Dispose()
 
         Return rtn
     End Function

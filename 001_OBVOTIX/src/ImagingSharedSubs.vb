@@ -228,6 +228,7 @@ Module ImagingSharedSubs
             IMGFIL.Read()
             l_FilingCode = IMGFIL.GetInteger("EVTCOD")
         End If
+        IMGFIL.Dispose()
 
         Return l_FilingCode
 

@@ -407,8 +407,8 @@ Friend Class ImgCfgXml
             tmpAttribute = Nothing
         Else
             ConfigNode.Attributes("Printing").Value = prmPrinting
-            propPrinting = prmPrinting
         End If
+        propPrinting = prmPrinting
 
     End Sub
 

@@ -10,22 +10,22 @@ Module ImgDocQueue
                                        Optional ByVal prmCaseSequence As Integer = 0, _
                                        Optional ByVal prmMiscName As String = "") As Boolean
 
-        Dim DB As New IMGQUE
         Dim l_InQueue As Boolean
+        Using DB As New IMGQUE
 
-        If prmCaseYear = 0 Then
+            If prmCaseYear = 0 Then
 
-            If String.IsNullOrEmpty(prmMiscName) Then
-                l_InQueue = DB.DocsInQueForGroup(prmImgGroup)
+                If String.IsNullOrEmpty(prmMiscName) Then
+                    l_InQueue = DB.DocsInQueForGroup(prmImgGroup)
+                Else
+                    l_InQueue = DB.DocsInQueForMisc(prmImgGroup, prmMiscName)
+                End If
+
             Else
-                l_InQueue = DB.DocsInQueForMisc(prmImgGroup, prmMiscName)
+                l_InQueue = DB.DocsInQueForCase(prmImgGroup, prmCaseYear, prmCaseType, prmCaseSequence)
             End If
 
-        Else
-            l_InQueue = DB.DocsInQueForCase(prmImgGroup, prmCaseYear, prmCaseType, prmCaseSequence)
-        End If
-
-        DB.Dispose()
+        End Using
 
         Return l_InQueue
 

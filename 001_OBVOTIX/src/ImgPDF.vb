@@ -289,12 +289,12 @@ Partial Friend Class ImgPDF : Implements IDisposable
 
         lsCaseInfo.Append(propFileName)
         lsCaseInfo.Append(",")
-        lsCaseInfo.Append(String.Format("{0:D4}", propCaseYear.ToString))
+        lsCaseInfo.Append(String.Format("{0:D4}", propCaseYear))
         lsCaseInfo.Append(",")
         ' Pads the type to at least two characters, left aligned. For example, "F" becomes "F ".
         lsCaseInfo.Append(String.Format("{0,-2}", propCaseType))
         lsCaseInfo.Append(",")
-        lsCaseInfo.Append(String.Format("{0:D6}", propCaseSequence.ToString))
+        lsCaseInfo.Append(String.Format("{0:D6}", propCaseSequence))
         lsCaseInfo.Append(",")
         lsCaseInfo.Append(propInvID.ToString)
         lsCaseInfo.Append(",")
@@ -489,6 +489,9 @@ Partial Friend Class ImgPDF : Implements IDisposable
                 ipage = pdfDoc.Pages(i)
                 Dim bitmaparray() As System.Drawing.Bitmap = ipage.ExtractImages
                 iI = bitmaparray.Length
+                For Each l_Bitmap As System.Drawing.Bitmap In bitmaparray
+                    l_Bitmap.Dispose()
+                Next
                 Array.Clear(bitmaparray, 0, bitmaparray.Length)
                 ' Page objects are counted only on pages that hold images. One page over 1000
                 ' objects, or a running total over 1000, sets PrintToPDFReader.
@@ -708,7 +711,7 @@ Partial Friend Class ImgPDF : Implements IDisposable
     ''' saved only if at least one flatten succeeded; any other failure is swallowed.
     ''' </summary>
     Public Sub MakeAnnotationsPermanent(ByVal prmTypeOfCopy As Int16)
-        Dim iPage, annotCount As Integer
+        Dim iPage, annotCount, annotFailed As Integer
         Dim bSaveChanges As Boolean
         Try
             bSaveChanges = False
@@ -728,16 +731,17 @@ Partial Friend Class ImgPDF : Implements IDisposable
                 'cycle through all annotations and force them to be permanent
                 Dim oAnnotationCollection As Annotations.PDFAnnotationCollection = page.Annotations
                 ' The bound is fixed when the loop starts, and each pass flattens the first
-                ' annotation in the collection. One that fails is skipped without stopping the
-                ' rest.
+                ' annotation in the collection that has not failed. One that fails is skipped
+                ' without stopping the rest.
+                annotFailed = 0
                 For annotCount = 0 To oAnnotationCollection.Count - 1
                     Try
                         '' This code fixes a GDI+ Runtime Error 'Parameter is not valid."
                         '' ...PDF4NET objects on earliers version of this...
-                        oAnnotationCollection(0).Flatten()
+                        oAnnotationCollection(annotFailed).Flatten()
                         bSaveChanges = True
                     Catch ex As System.Exception
-                        'Do nothing.
+                        annotFailed += 1
                     End Try
                 Next
                 page = Nothing
@@ -803,7 +807,7 @@ Partial Friend Class ImgPDF : Implements IDisposable
         appendDoc.SerialNumber = "YOUR-PDF4NET-SERIAL-NUMBER"
 
         For icount As Integer = 0 To appendDoc.Pages.Count - 1
-            pdfDoc.Pages.Insert(InsertAtPageNum, appendDoc.Pages(icount))
+            pdfDoc.Pages.Insert(InsertAtPageNum + icount, appendDoc.Pages(icount))
         Next
         SavePDF()
     End Sub
@@ -853,9 +857,10 @@ Partial Friend Class ImgPDF : Implements IDisposable
     ''' </summary>
     Public Function AddMultipleImages(ByVal ImagePath As String, ByVal FileName As String) As String
         Dim tmpTempPath As String
+        Dim SourceBitmap As System.Drawing.Bitmap = Nothing
 
         Try
-            Dim SourceBitmap As New System.Drawing.Bitmap(ImagePath)
+            SourceBitmap = New System.Drawing.Bitmap(ImagePath)
             Dim PDFImage As O2S.Components.PDF4NET.Graphics.Shapes.PDFImage
             tmpTempPath = FileHandling.GetTempLocation(0)
             'Take the first dimension found in the document, this is usually the best guess
@@ -884,6 +889,7 @@ Partial Friend Class ImgPDF : Implements IDisposable
             SourceBitmap = Nothing
 
         Catch ex As System.Exception
+            If SourceBitmap IsNot Nothing Then SourceBitmap.Dispose()
             MsgBox("Image cannot be saved to the PDF.", MsgBoxStyle.Critical, "PCJIMS Imaging - Error")
             tmpTempPath = String.Empty
             FileName = String.Empty
@@ -971,14 +977,15 @@ Partial Friend Class ImgPDF : Implements IDisposable
 
                     ' Keeps fields 0 through 8, the nine case fields, and drops the hyperlink
                     ' fields after them. For example, 15 fields become 9. The loop leaves a
-                    ' trailing comma, which the Substring below removes.
+                    ' trailing comma, which the Substring removes; fewer fields are kept as they are.
                     If tmpArray.GetUpperBound(0) > 7 Then
                         tmpDocInfo = String.Empty
                         For z As Integer = tmpArray.GetLowerBound(0) To 8
                             tmpDocInfo = tmpDocInfo & tmpArray(z) & ","
                         Next
+                        tmpDocInfo = tmpDocInfo.Substring(0, tmpDocInfo.Length - 1)
                     End If
-                    pdfDoc.DocumentInformation.Keywords = tmpDocInfo.Substring(0, tmpDocInfo.Length - 1)
+                    pdfDoc.DocumentInformation.Keywords = tmpDocInfo
                     SavePDF()
 
                     Array.Clear(tmpArray, 0, tmpArray.GetUpperBound(0))
@@ -1211,8 +1218,8 @@ Partial Friend Class ImgPDF : Implements IDisposable
         ' Debenu PDF Library
         Dim objLibrary As New OBVOTIX.Imaging.DebenuPDF()
 
-        Call objLibrary.ExtractPagesToNewPDF(prmDocPath, strOutput)
         Try
+            Call objLibrary.ExtractPagesToNewPDF(prmDocPath, strOutput)
             pdfDoc = New PDFDocument(strOutput)
             propDocPath = strOutput
             bReturn = True
@@ -1249,9 +1256,10 @@ Partial Friend Class ImgPDF : Implements IDisposable
         Catch ex As System.Exception
             'Here we fix issue on CaseID 3143135
             If ex.Message.ToLower = "cannot load pdf file." And prmExternalFile Then
-                If Not TryDebanu(prmDocPath) Then MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+                If Not TryDebanu(prmDocPath) Then MsgBox(ex.Message, MsgBoxStyle.OkOnly) : Throw
             Else
                 MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+                Throw
             End If
         End Try
 

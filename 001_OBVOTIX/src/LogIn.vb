@@ -6,7 +6,7 @@ Module LogIn
     ''' The login password comes from the inter-process server. An empty result stops the login with
     ''' a message.
     ''' </summary>
-    Public Function LogIntoImaging(ByVal AS400DB As Connection.Database, ByVal prmUserID As String, ByVal CheckLicense As Boolean, Optional ByVal SuppressMessage As Boolean = False) As Boolean
+    Public Function LogIntoImaging(ByRef AS400DB As Connection.Database, ByVal prmUserID As String, ByVal CheckLicense As Boolean, Optional ByVal SuppressMessage As Boolean = False) As Boolean
 
         Try
 
@@ -15,8 +15,7 @@ Module LogIn
             Dim l_Password As String = Connection.InterProcessServer.GetServerID(prmUserID)
             If Not String.IsNullOrEmpty(l_Password) Then
 
-                ' Reassigning the parameter does not change the caller's variable, because it is
-                ' passed ByVal.
+                ' The caller's variable gets the opened database, because it is passed ByRef.
                 AS400DB = New Connection.Database("OBVOTIX Imaging", True)
                 Dim l_LogOnOk As Boolean = AS400DB.Open(prmUserID.Trim, l_Password, SuppressMessage)
 

@@ -9,10 +9,10 @@ Friend Class frmEditSeals
 
 
     Private Sub SetSaveButton()
-        ' Save is enabled only when both the description and the path are non-blank after
-        ' trimming.
+        ' Save is enabled only when the description is non-blank after trimming, and so is the
+        ' path unless an existing seal is edited.
         Me.btnSave.Enabled = ((Not String.IsNullOrEmpty(Me.txtDescription.Text.Trim) And
-                                Not String.IsNullOrEmpty(Me.txtSealPath.Text.Trim)))
+                                (Not String.IsNullOrEmpty(Me.txtSealPath.Text.Trim) Or ViewMode = "*EDIT")))
     End Sub
 
     Private Function ErrorInFields() As Boolean
@@ -24,7 +24,7 @@ Friend Class frmEditSeals
             FormFunctions.GiveErrorMessage(txtSealPath, "Invalid path to seal.")
             Return True
         End If
-        If Not ValidateImageSize(txtSealPath.Text) Then
+        If Not String.IsNullOrEmpty(txtSealPath.Text) AndAlso Not ValidateImageSize(txtSealPath.Text) Then
             FormFunctions.GiveErrorMessage(txtSealPath, "The file selected is too large to be used for a seal. Maximum file size = 100kb. Maximum dimensions = 250 x 250.")
             Return True
         End If
@@ -57,20 +57,21 @@ Friend Class frmEditSeals
         ' Clearing the path disables Save while the dialog is open. Cancelling the dialog restores
         ' the previous path but leaves the picture unchanged.
         Me.txtSealPath.Clear()
-        Dim objFD As New OpenFileDialog
+        Using objFD As New OpenFileDialog
 
-        objFD.Filter = "Image files (*.jpg;*.png;*.gif;*.bmp)|*.jpg;*.png;*.gif;*.bmp"
-        objFD.Multiselect = False
-        objFD.DefaultExt = "JPG"
-        objFD.Title = "Select image file that contains a seal."
-        If objFD.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Me.txtSealPath.Text = objFD.FileName
-            PicBox.Load(txtSealPath.Text)
-        Else
-            If Not String.IsNullOrEmpty(strLastFilePath) Then
-                Me.txtSealPath.Text = strLastFilePath
+            objFD.Filter = "Image files (*.jpg;*.png;*.gif;*.bmp)|*.jpg;*.png;*.gif;*.bmp"
+            objFD.Multiselect = False
+            objFD.DefaultExt = "JPG"
+            objFD.Title = "Select image file that contains a seal."
+            If objFD.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Me.txtSealPath.Text = objFD.FileName
+                PicBox.Load(txtSealPath.Text)
+            Else
+                If Not String.IsNullOrEmpty(strLastFilePath) Then
+                    Me.txtSealPath.Text = strLastFilePath
+                End If
             End If
-        End If
+        End Using
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -137,10 +138,13 @@ Friend Class frmEditSeals
             Dim Pic() As Byte = CType(adoGENSEAL.GetBytes("SEALIMG"), Byte())
             Dim JITempFile As String
             ' Stored bytes are written to a numbered temp file and loaded from there. The new
-            ' Bitmap copies the loaded image for display.
+            ' Bitmap copies the loaded image for display, and the temp file is then removed.
             JITempFile = FolderFunctions.GetTempFolder(True) & "JITemp" & FreeFile() & ".tmp"
             File.WriteAllBytes(JITempFile, Pic)
-            TempPic = New Bitmap(Bitmap.FromFile(JITempFile))
+            Using l_Loaded As Image = Bitmap.FromFile(JITempFile)
+                TempPic = New Bitmap(l_Loaded)
+            End Using
+            File.Delete(JITempFile)
             Me.PicBox.Image = TempPic
         Else
             ViewMode = "*ADD"

@@ -94,7 +94,8 @@ Friend Class frmFilingTypes
             If propShowSealed = "N" Then strSecureFlgs = strSecureFlgs & "'S'"
 
             ' TrimEnd drops the trailing comma when Sealed is not listed, e.g. "'I','C'," becomes
-            ' "in ('I','C')".
+            ' "in ('I','C')". With no flag left, "in ('')" lists nothing.
+            If strSecureFlgs = String.Empty Then strSecureFlgs = "''"
             strWhere = strWhere & strSecureFlgs.TrimEnd(","c) & ")"
         End If
 

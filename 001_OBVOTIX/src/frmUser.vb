@@ -76,6 +76,8 @@ Friend Class frmUser
                 End If
 
                 If String.IsNullOrEmpty(grd.ItemString(i, "USRGRPID")) Then
+                    grd.Row = i
+                    Call UpdateFormControls(i)
                     Call FormFunctions.GiveErrorMessage(cboUSRGRPID, "User group cannot be blank.")
                     ErrorInFields = True
                     Exit Function
@@ -166,8 +168,6 @@ Friend Class frmUser
             ' Hidden rows are included, because deleted rows are only hidden and must still reach
             ' the Delete case.
             For GridRow As Integer = grd.Rows.Fixed To grd.Rows.Count - 1 'unmodified and modified rows
-                Dim ob As IMGUSR
-
                 Dim GroupID As String
                 ' Only GAL may move a user to another imaging group. Everyone else always saves
                 ' with their own GroupID.
@@ -178,33 +178,33 @@ Friend Class frmUser
                 End If
 
                 If Not String.IsNullOrEmpty(grd.ItemString(GridRow, "MODIFIED")) Then
-                    ob = New IMGUSR
+                    Using ob As New IMGUSR
 
-                    Select Case grd.ItemString(GridRow, "MODIFIED") 'action
-                        Case jmModifiedRow
-                            ob.Update(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
-                                grd.CellCheckedYN(GridRow, grd.Cols("ACTIVEFLAG").Index), grd.CellCheckedYN(GridRow, grd.Cols("BOSSFLG").Index))
+                        Select Case grd.ItemString(GridRow, "MODIFIED") 'action
+                            Case jmModifiedRow
+                                ob.Update(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
+                                    grd.CellCheckedYN(GridRow, grd.Cols("ACTIVEFLAG").Index), grd.CellCheckedYN(GridRow, grd.Cols("BOSSFLG").Index))
 
-                            ' Keeps the in-memory session user in step when editing your own row.
-                            ' The log call below then uses the updated GroupID.
-                            If grd.ItemString(GridRow, "USRID") = CurrentUser.UserID Then
-                                CurrentUser.UserName = grd.ItemString(GridRow, "USRNAME")
-                                CurrentUser.UserGroupID = grd.ItemString(GridRow, "USRGRPID")
-                                CurrentUser.GroupID = GroupID
-                            End If
+                                ' Keeps the in-memory session user in step when editing your own row.
+                                ' The log call below then uses the updated GroupID.
+                                If grd.ItemString(GridRow, "USRID") = CurrentUser.UserID Then
+                                    CurrentUser.UserName = grd.ItemString(GridRow, "USRNAME")
+                                    CurrentUser.UserGroupID = grd.ItemString(GridRow, "USRGRPID")
+                                    CurrentUser.GroupID = GroupID
+                                End If
 
-                            Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Modified, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
-                        Case jmNewRow
-                            ob.Insert(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
-                                grd.CellCheckedYN(GridRow, grd.Cols("ACTIVEFLAG").Index), grd.CellCheckedYN(GridRow, grd.Cols("BOSSFLG").Index))
+                                Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Modified, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
+                            Case jmNewRow
+                                ob.Insert(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
+                                    grd.CellCheckedYN(GridRow, grd.Cols("ACTIVEFLAG").Index), grd.CellCheckedYN(GridRow, grd.Cols("BOSSFLG").Index))
 
-                            Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Added, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
-                        Case jmDeleteRow
-                            ob.Delete(grd.ItemString(GridRow, "USRID"))
+                                Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Added, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
+                            Case jmDeleteRow
+                                ob.Delete(grd.ItemString(GridRow, "USRID"))
 
-                            Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Deleted, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
-                    End Select
-                    ob.Dispose()
+                                Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Deleted, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
+                        End Select
+                    End Using
                 End If
             Next
 

@@ -115,7 +115,7 @@ Friend Class frmUserGroups
                     "IfNull(IU.USERCOUNT,0) As USERCOUNT From GALIMG.IMGUSRGRP As UG " &
                     "Left Join GALIMG.IMGUSRGRPRUL As UGR On UG.USRGRPID = UGR.USRGRPID  And UG.GRPID = UGR.GRPID " &
                     "Left Join(Select Count(*) As USERCOUNT,USRGRPID,GRPID From GALIMG.IMGUSR " &
-                "Group By USRGRPID,GRPID) As IU On UG.USRGRPID = IU.USRGRPID And UG.GRPID = IU.GRPID Order By UG.GRPID")
+                "Group By USRGRPID,GRPID) As IU On UG.USRGRPID = IU.USRGRPID And UG.GRPID = IU.GRPID Order By UG.GRPID, UG.USRGRPID, UGR.RULID")
         Else
             adoIMGUSERGROUPS.Connect("Select UG.USRGRPID,UG.GRPID,UGR.RULID, IfNull(IU.USERCOUNT,0) As USERCOUNT " &
                     "From GALIMG.IMGUSRGRP As UG Left Join GALIMG.IMGUSRGRPRUL As UGR On UG.USRGRPID = UGR.USRGRPID  And " &
@@ -124,15 +124,17 @@ Friend Class frmUserGroups
                     "UG.GRPID = IU.GRPID Where UG.GRPID = ? Order By UG.USRGRPID, UGR.RULID", CurrentUser.GroupID)
         End If
 
-        ' Rows for one group must arrive together. Only a change of USRGRPID starts a new grid
-        ' row.
+        ' Rows for one group must arrive together. A change of USRGRPID or GRPID starts a new
+        ' grid row.
         Dim PriorUserGrpID As String = String.Empty
+        Dim PriorImgGrpID As String = String.Empty
 
         While adoIMGUSERGROUPS.Read
 
-            If PriorUserGrpID <> adoIMGUSERGROUPS.GetString("USRGRPID") Then
+            If PriorUserGrpID <> adoIMGUSERGROUPS.GetString("USRGRPID") OrElse PriorImgGrpID <> adoIMGUSERGROUPS.GetString("GRPID") Then
 
                 PriorUserGrpID = adoIMGUSERGROUPS.GetString("USRGRPID")
+                PriorImgGrpID = adoIMGUSERGROUPS.GetString("GRPID")
 
                 grd.AddItem(adoIMGUSERGROUPS.GetString("USRGRPID"))
 
@@ -438,7 +440,7 @@ Friend Class frmUserGroups
                         Next
 
                     Else
-                        If UserGrpID <> "ADMINISTRATOR" Or UserGrpID <> "VIEW ONLY" Then 'Changed Row
+                        If UserGrpID <> "ADMINISTRATOR" And UserGrpID <> "VIEW ONLY" Then 'Changed Row
                             ' The OLD keys let a renamed group or changed imaging group be updated
                             ' in place.
                             AdoIMGUSRGRP.Update(UserGrpID, grd.ItemString(row, "GRPID"), grd.ItemString(row, "OLDUSRGRPID"), grd.ItemString(row, "OLDIMAGINGGRPID"))
@@ -464,7 +466,10 @@ Friend Class frmUserGroups
                 End If
             Next
 
-
+            ' Save is disabled before Close because FormClosing passes btnSave to QuerySave, whose
+            ' result can cancel the close. When saving failed the form stays open with its edits.
+            btnSave.Enabled = False
+            Me.Close()
         Catch ex As Exception
             Call ErrorLog.ReportError(ex, CurrentUser.UserName, CurrentUser.UserID, "")
         Finally
@@ -474,11 +479,6 @@ Friend Class frmUserGroups
             If AdoIMGUSRGRPRUL IsNot Nothing Then
                 AdoIMGUSRGRPRUL.Dispose()
             End If
-
-            ' Save is disabled before Close because FormClosing passes btnSave to QuerySave, whose
-            ' result can cancel the close. The form closes even when saving failed.
-            btnSave.Enabled = False
-            Me.Close()
         End Try
         Cursor = Cursors.Default
 
