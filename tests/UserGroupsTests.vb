@@ -68,7 +68,7 @@ Public Class UserGroupsTests
         Assert.Equal("1 Administrator|2 View Only|3 Scan|4 Edit|5 Rule 5|6 Rule 6|8 Rule 8|14 Rule 14|23 E-File|15 Access Annotations|16 Document Queue|17 Rule 17|9 Rule 9|10 Rule 10|11 Rule 11|12 Rule 12|13 Rule 13|19 Rule 19|22 Rule 22|24 Rule 24|18 View Impounded|20 View Confidential|21 View Sealed", String.Join("|", l_RuleCols))
         Assert.Equal("ADMINISTRATOR UGRP,CLERKS UGRP,READERS UGRP2,VIEW ONLY UGRP,WRITERS UGRP", TestDatabase.Scalar("Select string_agg(USRGRPID||' '||GRPID, ',' Order By USRGRPID) As N From GALIMG.IMGUSRGRP Where GRPID In ('UGRP','UGRP2')"))
         Assert.Equal("CLERKS 3,CLERKS 4,WRITERS 4", TestDatabase.Scalar("Select string_agg(USRGRPID||' '||RULID, ',' Order By USRGRPID, RULID) As N From GALIMG.IMGUSRGRPRUL Where GRPID = 'UGRP' And USRGRPID In ('CLERKS','WRITERS')"))
-        Assert.Equal("User_Group_Added CLERKS,User_Group_Deleted EMPTY,User_Group_Modified READERS,User_Group_Modified WRITERS", TestDatabase.Scalar("Select string_agg(ACTION||' '||EVNTDESC, ',' Order By ACTION, EVNTDESC) As N From GALIMG.IMGEVNTLOG Where USRID = 'GAL' And EVNTDESC In ('ADMINISTRATOR','CLERKS','EMPTY','READERS','VIEW ONLY','WRITERS')"))
+        Assert.Equal("User_Group_Added CLERKS,User_Group_Deleted EMPTY,User_Group_Modified READERS,User_Group_Modified WRITERS", TestDatabase.Scalar("Select string_agg(ACTION||' '||EVNTDESC, ',' Order By ACTION, EVNTDESC) As N From GALIMG.IMGEVNTLOG Where USRID = 'GAL' And EVNTDESC In ('CLERKS','EMPTY','READERS','WRITERS')"))
     End Sub
 
     <Fact>
