@@ -275,7 +275,7 @@ Public Class frmStatus
                 End Using
             Catch ex As Exception
                 Errors.Add("There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  " & vbNewLine & Line)
-                Throw New GALException("There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  " & vbNewLine & Line)
+                Throw New GALException(Globals.ERR_PARSE_LASTEST_FILE & vbNewLine & Line)
             End Try
         End If
     End Sub
@@ -358,7 +358,6 @@ Public Class frmStatus
 
             If ServerFile.Name.ToUpper.Contains(".DA0") Then
                 'Due to some compression issues, this file won't pass properly.  Force an update.
-                DL.DownloadAsBinary(Globals.AppUpdateURL + ServerFile.Name, Path.Combine(Globals.TempPath, ServerFile.Name))
                 CompareVersions = True
             ElseIf ServerFile.Version.IsEmpty Then
                 'The file has no version #.  Compare file sizes.
