@@ -92,7 +92,7 @@ Module Globals
     Public Const ERR_SERVER_FILE_NOT_FOUND As String = "One or more requested updates cannot be found on the JIMS Update site.  Please contact Contoso Tech Support."
     Public Const ERR_FILE_RETRIEVAL As String = "There was an error retrieving one or more files.  Please try running JIMS Update again."
     Public Const ERR_OPEN_LATEST_FILE As String = "There was a problem accessing the downloaded list of updates.  Please run JIMS Update again."
-    Public Const ERR_PARSE_LASTEST_FILE As String = "There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  "   'Append line at end
+    Public Const ERR_PARSE_LATEST_FILE As String = "There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  "   'Append line at end
     Public Const ERR_VERSION_STRING As String = "There was in error in comparing file versions.  Please contact Contoso tech support."
     Public Const ERR_COLLECTION_ADD As String = "There was an error adding a file to a file group."
     Public Const ERR_LOCATING_UPDATE As String = "There was an error copying an updated file:  "

@@ -47,7 +47,7 @@ Public Class frmFileLocks
     End Sub
 
     Private Delegate Sub RefreshLocksDelegate()
-    Private Delegate Sub AddProcessesToListBoxDelegate(ProcNames As List(Of Process))
+    Private Delegate Sub AddProcessesToListBoxDelegate(Procs As List(Of Process))
     Private Sub AddProcessesToListBox(Procs As List(Of Process))
         ' RefreshLocks is called from the worker thread, so the list box update is marshalled to
         ' the UI thread.

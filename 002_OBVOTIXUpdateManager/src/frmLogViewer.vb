@@ -24,21 +24,21 @@ Public Class frmLogViewer
     Private Sub LogViewerForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ln As String
         Dim g As Graphics
-        Dim sz As Integer
-        Dim i As Integer = 0
+        Dim LineWidth As Integer
+        Dim MaxWidth As Integer = 0
         g = lstLog.CreateGraphics
         lstLog.Items.Clear()
 
         For Each ln In Split(log.ToString(), vbCrLf)
             lstLog.Items.Add(ln)
-            sz = CInt(g.MeasureString(ln, lstLog.Font).Width)
-            If sz > i Then i = sz
+            LineWidth = CInt(g.MeasureString(ln, lstLog.Font).Width)
+            If LineWidth > MaxWidth Then MaxWidth = LineWidth
             lstLog.SelectedIndex = lstLog.Items.Count - 1
         Next
 
         g.Dispose()
         lstLog.SelectedIndex = 0
-        lstLog.HorizontalExtent = i
+        lstLog.HorizontalExtent = MaxWidth
 
     End Sub
 

@@ -260,13 +260,13 @@ Public Class frmStatus
                     While Not sr.EndOfStream
                         Line = sr.ReadLine
                         If Line <> String.Empty And Microsoft.VisualBasic.Left(Line, 1) <> "'" Then
-                            Dim tabs As String() = Split(Line, vbTab)
-                            Dim groupname = tabs(0)
-                            Dim filename = tabs(1)
+                            Dim Fields As String() = Split(Line, vbTab)
+                            Dim groupname = Fields(0)
+                            Dim filename = Fields(1)
 
                             If FileIsUnderUpdateControl(filename) Then
                                 RemoteFiles(groupname).Files(filename) = filename
-                                RemoteFileDetails(filename) = New UpdateFileInfo(filename, New FileVersion(tabs(2)), CInt(tabs(3)))
+                                RemoteFileDetails(filename) = New UpdateFileInfo(filename, New FileVersion(Fields(2)), CInt(Fields(3)))
                             End If
                         ElseIf Line.Contains("IS:VersionString") Then
                             Globals.NewVersion = New PatchVersion(Line.Substring(Line.IndexOf("IS:VersionString") + "IS:VersionString".Length + 1))
@@ -275,7 +275,7 @@ Public Class frmStatus
                 End Using
             Catch ex As Exception
                 Errors.Add("There was a problem reading the list of updates - the file is probably corrupt.  Please run JIMS Update again.  Problem line:  " & vbNewLine & Line)
-                Throw New GALException(Globals.ERR_PARSE_LASTEST_FILE & vbNewLine & Line)
+                Throw New GALException(Globals.ERR_PARSE_LATEST_FILE & vbNewLine & Line)
             End Try
         End If
     End Sub
@@ -284,7 +284,7 @@ Public Class frmStatus
         Dim list As String = Path.Combine(Globals.TempPath, "masterlist.txt")
         If System.IO.File.Exists(list) Then
             Dim strFilename = Path.GetFileName(Filename).ToUpper
-            Using sr As New StreamReader(Path.Combine(Globals.TempPath, "masterlist.txt"))
+            Using sr As New StreamReader(list)
                 While Not sr.EndOfStream
                     Dim tmp As String = sr.ReadLine.ToUpper
                     If tmp.Contains(strFilename) Then Return True
@@ -380,16 +380,16 @@ Public Class frmStatus
 
     Private Function GetTargetPathForGroup(GroupName As String) As String
         Dim tmpTarget, tmpVariable As String
-        Dim gIndex, gTarget As Integer
+        Dim VariableStart, VariableEnd As Integer
 
         tmpTarget = New FGIFileObject(Path.Combine(Globals.TempPath, Globals.FGIFile)).PropertyValue(GroupName, "Target")
-        gIndex = tmpTarget.IndexOf("<")
+        VariableStart = tmpTarget.IndexOf("<")
 
-        While gIndex >= 0
-            gTarget = tmpTarget.IndexOf(">", gIndex)
-            tmpVariable = tmpTarget.Substring(gIndex, gTarget - gIndex + 1)
+        While VariableStart >= 0
+            VariableEnd = tmpTarget.IndexOf(">", VariableStart)
+            tmpVariable = tmpTarget.Substring(VariableStart, VariableEnd - VariableStart + 1)
             tmpTarget = tmpTarget.Replace(tmpVariable, InstallShieldVariables.GetInstallShieldDirectoryVariable(tmpVariable, Path.Combine(Globals.TempPath, Globals.FGIFile)))
-            gIndex = tmpTarget.IndexOf("<", gIndex)
+            VariableStart = tmpTarget.IndexOf("<", VariableStart)
         End While
 
         Return tmpTarget
@@ -612,7 +612,7 @@ Public Class frmStatus
         Dim LocalFile As String
         Dim intTotal As Integer
         Dim intCurrent As Integer
-        Dim fiZip As FileInfo
+        Dim fiDownload As FileInfo
 
         'Count the total files to be downloaded for the overall progress bar
         For Each fg As FileGroup In UpdateFiles.Items
@@ -634,9 +634,9 @@ Public Class frmStatus
                         If DL.DownloadAsBinary(Globals.AppUpdateURL & SourceFile, LocalFile) Then
                             ' Validate the file size.
                             ' If it matches, continue.  If not, retry up to 5 times.
-                            fiZip = New FileInfo(LocalFile)
-                            Me.EventLog.Add(String.Format("Checking file size: {0}, Expected: {1}, Found {2}", SourceFile, UpdateDetails(SourceFile).Size, fiZip.Length))
-                            If UpdateDetails(SourceFile).Size = fiZip.Length Then
+                            fiDownload = New FileInfo(LocalFile)
+                            Me.EventLog.Add(String.Format("Checking file size: {0}, Expected: {1}, Found {2}", SourceFile, UpdateDetails(SourceFile).Size, fiDownload.Length))
+                            If UpdateDetails(SourceFile).Size = fiDownload.Length Then
                                 Exit For
                             Else
                                 ' File size mismatch.  Re-download.
