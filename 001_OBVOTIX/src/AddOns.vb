@@ -14,12 +14,12 @@ Module AddOns
 		Dim intValue As Integer = ImagingSharedSubs.ImagingAddOns
 		Select Case intValue
 			Case 1
-				CheckForAddOn = CBool(prmAddOn = ImgAddOn.jmEAppeal)
+				CheckForAddOn = (prmAddOn = ImgAddOn.jmEAppeal)
 			Case 2
-				CheckForAddOn = CBool(prmAddOn = ImgAddOn.jmCriminalEFile)
+				CheckForAddOn = (prmAddOn = ImgAddOn.jmCriminalEFile)
 			Case 3
-				CheckForAddOn = CBool((prmAddOn = ImgAddOn.jmEAppeal) Or _
-					(prmAddOn = ImgAddOn.jmCriminalEFile))
+				CheckForAddOn = (prmAddOn = ImgAddOn.jmEAppeal) Or _
+					(prmAddOn = ImgAddOn.jmCriminalEFile)
 			Case 4
 				CheckForAddOn = False
 			Case 5

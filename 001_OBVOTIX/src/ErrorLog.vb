@@ -17,7 +17,7 @@ Module ErrorLog
 	''' writes the desktop dump.
 	''' </summary>
 	Private Function OpenErrorLog() As Boolean
-		Dim OpenDiagnostic As Boolean = False
+		Dim LogOpened As Boolean = False
 		Dim FilePath As String = App.App.Path & "\Error.log"
 		Try
 			If System.IO.File.Exists(FilePath) Then
@@ -26,11 +26,11 @@ Module ErrorLog
 				ErrorStream = New FileStream(FilePath, FileMode.Create, FileAccess.Write)
 			End If
 			ErrorStreamWriter = New StreamWriter(ErrorStream)
-			OpenDiagnostic = True
+			LogOpened = True
 		Catch ex As Exception
 			'unable to open error log
 		End Try
-		Return OpenDiagnostic
+		Return LogOpened
 	End Function
 
 	''' <summary>
@@ -46,7 +46,7 @@ Module ErrorLog
 
 	Public Sub ReportError(ByVal prmException As Exception, Optional ByVal prmUserName As String = "", Optional ByVal prmUserID As String = "", _
 	  Optional ByVal CustomMessage As String = "")
-		Dim ImageDiagnostic As Boolean
+		Dim ScreenshotSaved As Boolean
 		' A CustomMessage replaces the exception text in the box only. Both texts are still
 		' logged.
 		If String.IsNullOrEmpty(CustomMessage) Then
@@ -139,10 +139,10 @@ Module ErrorLog
 			End While
 		End Using
 
-		' ImageDiagnostic records whether the screenshot file exists. It decides both the
-		' attachment and the wording of the messages.
+		' Whether the screenshot file exists decides both the attachment and the wording of the
+		' messages.
 		ScreenCapture.CaptureScreen(captureFile, 50)
-		ImageDiagnostic = File.Exists(captureFile)
+		ScreenshotSaved = File.Exists(captureFile)
 
 		If MsgBox("Would you like to automatically send error information to Contoso?  This will require an available internet connection, which we can bring up for you if needed.", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 			Dim mailClient As New SmtpClient
@@ -154,7 +154,7 @@ Module ErrorLog
 			mail.Subject = "PCJIMS Imaging Dump - " & CountyName & " - " & prmUserID & " - " & prmUserName
 			mail.Body = "Error: " & prmException.Message & vbNewLine & "Stack trace: " & prmException.StackTrace
 			mail.Attachments.Add(New Attachment(filename))
-			If ImageDiagnostic Then
+			If ScreenshotSaved Then
 				mail.Attachments.Add(New Attachment(captureFile))
 			End If
 			' The files are deleted only after a successful send. On failure they stay on the
@@ -168,7 +168,7 @@ Module ErrorLog
 				DeleteFile(captureFile)
 			Catch ex As Exception
 				mail.Dispose()
-				If ImageDiagnostic Then
+				If ScreenshotSaved Then
 					MsgBox("Error sending email - a diagnostic file, " & filename & " has been saved to your desktop, along with an image of the crashed application, " & captureFile & "." & vbNewLine & "Please e-mail them to support@vendor.example.", MsgBoxStyle.Critical, "PCJIMS Imaging - I/O Error")
 				Else
 					MsgBox("Error sending email - a diagnostic file, " & filename & " has been saved to your desktop." & vbNewLine & "Please e-mail it to support@vendor.example.", MsgBoxStyle.Critical, "PCJIMS Imaging - I/O Error")
@@ -177,7 +177,7 @@ Module ErrorLog
 			mailClient.Dispose()
 			mailClient = Nothing
 		Else
-			If ImageDiagnostic Then
+			If ScreenshotSaved Then
 				MsgBox("A diagnostic file, " & filename & " has been saved to your desktop, along with an image of the crashed application, " & captureFile & "." & vbNewLine & "Please e-mail them to support@vendor.example.", MsgBoxStyle.Critical, "PCJIMS Imaging - I/O Error")
 			Else
 				MsgBox("A diagnostic file, " & filename & " has been saved to your desktop." & vbNewLine & "Please e-mail it to support@vendor.example.", MsgBoxStyle.Critical, "PCJIMS Imaging - I/O Error")

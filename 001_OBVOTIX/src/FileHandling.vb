@@ -104,10 +104,10 @@ Module FileHandling
 
 	Public Function CheckForLargeFile(ByVal FilePath As String) As Boolean
 		CheckForLargeFile = False
-		Dim FileInfo As New System.IO.FileInfo(FilePath)
+		Dim Info As New System.IO.FileInfo(FilePath)
 		' The limit is 5,000,000 bytes, which is below 5 MiB. A missing file throws
 		' FileNotFoundException.
-		If FileInfo.Length > 5000000 Then
+		If Info.Length > 5000000 Then
 			CheckForLargeFile = True
 		End If
 	End Function

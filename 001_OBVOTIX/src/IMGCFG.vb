@@ -21,7 +21,7 @@ Friend Class IMGCFG
 
     Private propDBVersion As Short '* Database Version number,
     ' not the version of the application.
-    ' It is used when a backwitness
+    ' It is used when a back-end
     ' change requires a database field
     ' change for all applications.
 
@@ -132,7 +132,7 @@ Friend Class IMGCFG
 
         ' The format argument is yyyyMMdd. propMicrofilmDate is left unchanged, so a later
         ' UpdateXML writes the earlier value.
-        adoIMGCFG.Connect(jmSQLUpdateMicrofilmIMGCFG, DateTimeFunctions.GetDateAsInteger(CStr(Now.ToShortDateString), Nothing, "yyyyMMdd"))
+        adoIMGCFG.Connect(jmSQLUpdateMicrofilmIMGCFG, DateTimeFunctions.GetDateAsInteger(Now.ToShortDateString, Nothing, "yyyyMMdd"))
 
     End Sub
 
@@ -228,9 +228,9 @@ Friend Class IMGCFG
 
         adoIMGCFG.Connect(jmSQLSelectIMGCFG)
 
-        ' Parses as Not (HasRows = False), so a row is read only when the select returned one.
-        ' Otherwise every field keeps its default of Nothing or 0.
-        If Not adoIMGCFG.HasRows = False Then
+        ' A row is read only when the select returned one. Otherwise every field keeps its
+        ' default of Nothing or 0.
+        If adoIMGCFG.HasRows Then
             adoIMGCFG.Read()
             propNCICCode = adoIMGCFG.GetString("NCICOD")
             propDBVersion = adoIMGCFG.GetShort("DBVER")

@@ -10,7 +10,7 @@ Class IMGUSRGRPRUL
 #Region "Private Declarations"
 	Private disposedValue As Boolean		'To detect redundant calls
 
-	Private adoIMGUSERGRPRUL As OBVOTIX.Connection.DataReader
+	Private adoIMGUSRGRPRUL As OBVOTIX.Connection.DataReader
 
 #End Region
 
@@ -60,7 +60,7 @@ Class IMGUSRGRPRUL
 	''' sent as 0.
 	''' </summary>
 	Public Sub Insert()
-		adoIMGUSERGRPRUL.Connect(jmSQLInsertIMGUSRGRPRUL, propUserGroupID, _
+		adoIMGUSRGRPRUL.Connect(jmSQLInsertIMGUSRGRPRUL, propUserGroupID, _
 		  propRuleID, propGroupID)
 	End Sub
 
@@ -68,7 +68,7 @@ Class IMGUSRGRPRUL
 	''' Takes the values as arguments and leaves the properties unchanged.
 	''' </summary>
 	Public Sub Insert(ByVal prmUserGroupID As String, ByVal prmRuleID As Short, ByVal prmGroupID As String)
-		adoIMGUSERGRPRUL.Connect(jmSQLInsertIMGUSRGRPRUL, prmUserGroupID, _
+		adoIMGUSRGRPRUL.Connect(jmSQLInsertIMGUSRGRPRUL, prmUserGroupID, _
 		  prmRuleID, prmGroupID)
 	End Sub
 
@@ -77,7 +77,7 @@ Class IMGUSRGRPRUL
 	''' deleted and no error is raised.
 	''' </summary>
 	Public Sub Delete()
-		adoIMGUSERGRPRUL.Connect(jmSQLDeleteIMGUSRGRPRUL, propUserGroupID, _
+		adoIMGUSRGRPRUL.Connect(jmSQLDeleteIMGUSRGRPRUL, propUserGroupID, _
 		  propRuleID, propGroupID)
 	End Sub
 
@@ -85,13 +85,13 @@ Class IMGUSRGRPRUL
 	''' Same match rule as the property form, using the arguments instead.
 	''' </summary>
 	Public Sub Delete(ByVal prmUserGroupID As String, ByVal prmRuleID As Short, ByVal prmGroupID As String)
-		adoIMGUSERGRPRUL.Connect(jmSQLDeleteIMGUSRGRPRUL, prmUserGroupID, _
+		adoIMGUSRGRPRUL.Connect(jmSQLDeleteIMGUSRGRPRUL, prmUserGroupID, _
 		  prmRuleID, prmGroupID)
 	End Sub
 #End Region
 
 	Sub New()
-		adoIMGUSERGRPRUL = New OBVOTIX.Connection.DataReader
+		adoIMGUSRGRPRUL = New OBVOTIX.Connection.DataReader
 	End Sub
 
 	'IDisposable
@@ -99,8 +99,8 @@ Class IMGUSRGRPRUL
 		If Not Me.disposedValue Then
 			If prmDisposing Then
 				' Free other state (managed objects).
-				adoIMGUSERGRPRUL.Close()
-				adoIMGUSERGRPRUL.Dispose()
+				adoIMGUSRGRPRUL.Close()
+				adoIMGUSRGRPRUL.Dispose()
 			End If
 		End If
 		Me.disposedValue = True

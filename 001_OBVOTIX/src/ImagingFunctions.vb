@@ -222,8 +222,7 @@ Module ImagingFunctions
     ''' <param name="prmFilePath">Fully qualified file path</param>
     ''' <returns>String - fully qualified file path</returns>
     Public Function CopyFileForImport(ByVal prmFilePath As String, ByVal prmFileName As String) As String
-        ' This holds the extension from GetExtension, including its leading dot.
-        Dim destDir As String = Path.GetExtension(prmFilePath)
+        Dim extension As String = Path.GetExtension(prmFilePath)
         Dim fileName As String
         If String.IsNullOrEmpty(prmFileName) Then
             ' Only a name taken from the path is upper-cased; a supplied name is kept as given
@@ -234,7 +233,7 @@ Module ImagingFunctions
             fileName = CleanUpFileName(prmFileName)
         End If
 
-        Dim fullPath As String = GetTempLocation(0) & fileName & destDir
+        Dim fullPath As String = GetTempLocation(0) & fileName & extension
 
         Dim fileExist As Boolean = True
         Dim extend As Integer = 1
@@ -242,7 +241,7 @@ Module ImagingFunctions
         ' REPORT1.pdf, then REPORT2.pdf, and so on.
         While fileExist
             If File.Exists(fullPath) Then
-                fullPath = GetTempLocation(0) & fileName & extend.ToString & destDir
+                fullPath = GetTempLocation(0) & fileName & extend.ToString & extension
                 extend += 1
             Else
                 fileExist = False

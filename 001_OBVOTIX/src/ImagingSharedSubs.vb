@@ -165,9 +165,9 @@ Module ImagingSharedSubs
 
     Public Sub UpdateConfigSettings(ByVal prmUpdateNonDBFiles As Boolean)
 
-        Dim XMLFile As New IMGCFG
-        XMLFile.UpdateXML(prmUpdateNonDBFiles)
-        XMLFile.Dispose()
+        Dim Config As New IMGCFG
+        Config.UpdateXML(prmUpdateNonDBFiles)
+        Config.Dispose()
 
     End Sub
 
@@ -199,17 +199,17 @@ Module ImagingSharedSubs
                         prmImgGrpID,
                         prmFileName.ToLower)
 
-        Dim OK2Cont As Boolean = l_query.HasRows
+        Dim StopForDuplicate As Boolean = l_query.HasRows
         l_query.Close()
         l_query.Dispose()
 
-        If OK2Cont Then
+        If StopForDuplicate Then
             If MsgBox("There is another document on this case with the same name. Continue?", MsgBoxStyle.YesNo, "PCJIMS Imaging - Documents with Same Name") = MsgBoxResult.Yes Then
-                OK2Cont = False
+                StopForDuplicate = False
             End If
         End If
 
-        Return OK2Cont
+        Return StopForDuplicate
 
     End Function
 

@@ -49,7 +49,7 @@ Friend Class ImgCfgXml
 
     Private propDBVersion As Short '* Database Version number,
     ' not the version of the application.
-    ' It is used when a backwitness
+    ' It is used when a back-end
     ' change requires a database field
     ' change for all applications.
     Public Property DBVersion() As Short
@@ -130,17 +130,17 @@ Friend Class ImgCfgXml
     ''' the configuration file. With .bak1 and .bak2 present the file becomes .bak3. When all five
     ''' exist they are deleted and the file becomes .bak1.
     ''' </summary>
-    Private Sub BackUpConfigFilePath()
+    Private Sub BackUpConfigFile()
         Dim iCnt As Integer = 1
-        Dim AppPath As String = IO.Path.GetDirectoryName(propConfigFilePath) & "\"
+        Dim ConfigFolder As String = IO.Path.GetDirectoryName(propConfigFilePath) & "\"
         Dim CfgFileName As String = IO.Path.GetFileNameWithoutExtension(propConfigFilePath)
 
-        Do While File.Exists(AppPath & CfgFileName & ".bak" & iCnt)
+        Do While File.Exists(ConfigFolder & CfgFileName & ".bak" & iCnt)
             iCnt = iCnt + 1
             If iCnt > 5 Then
                 Dim ibCnt As Integer = 1
                 Do While ibCnt <= 5
-                    FileHandling.DeleteFile(AppPath & CfgFileName & ".bak" & ibCnt)
+                    FileHandling.DeleteFile(ConfigFolder & CfgFileName & ".bak" & ibCnt)
                     ibCnt = ibCnt + 1
                 Loop
                 iCnt = 1
@@ -264,7 +264,7 @@ Friend Class ImgCfgXml
         For Each xNode In xNodes
             If (GetXMLAttribute(xNode, "NCIC") = LastNCIC) Then
                 ' The attribute must already exist, or the indexer returns Nothing and this line
-                ' throws. ValidateXMLAttribute checks for it first.
+                ' throws. SetCountyAttribute checks for it first.
                 xNode.Attributes(prmAttribName).Value = prmAttribNewValue
                 Exit For
             End If
@@ -275,7 +275,7 @@ Friend Class ImgCfgXml
     ''' <summary>
     ''' Empty when no County matches or the attribute is missing.
     ''' </summary>
-    Public Function GetCountyConfigValue(ByVal prmValue As String) As String
+    Public Function GetCountyConfigValue(ByVal prmAttribName As String) As String
         Dim xNodes As XmlNodeList
         Dim xNode As XmlNode
         Dim rStr As String = ""
@@ -284,7 +284,7 @@ Friend Class ImgCfgXml
 
         For Each xNode In xNodes
             If (GetXMLAttribute(xNode, "NCIC") = LastNCIC) Then
-                rStr = GetXMLAttribute(xNode, prmValue)
+                rStr = GetXMLAttribute(xNode, prmAttribName)
                 Exit For
             End If
         Next
@@ -317,7 +317,7 @@ Friend Class ImgCfgXml
     ''' Adds or overwrites the attribute on the LastNCIC County. An unchanged value is not
     ''' rewritten.
     ''' </summary>
-    Private Sub ValidateXMLAttribute(ByVal prmAttribute As String, ByVal prmAttributeValue As String)
+    Private Sub SetCountyAttribute(ByVal prmAttribute As String, ByVal prmAttributeValue As String)
         If CountyAttributeExists(prmAttribute) Then
             If prmAttributeValue <> GetCountyConfigValue(prmAttribute) Then
                 UpdateCountyAttributeValue(prmAttribute, prmAttributeValue)
@@ -355,21 +355,21 @@ Friend Class ImgCfgXml
                          ByVal prmDefaultPath As String,
                          ByVal prmRepoPath As String, ByVal prmMicrofilmDate As String,
                          ByVal prmAddOn As String, ByVal prmSkipNonDBFiles As Boolean)
-        ' LastNCIC must be set first, because every ValidateXMLAttribute call acts on the County
+        ' LastNCIC must be set first, because every SetCountyAttribute call acts on the County
         ' whose NCIC equals it. If no County has prmNCIC, none of the calls change anything.
         UpdateLastNCIC(prmNCIC)
         ' Writes back this instance's own Printing value, whether it was loaded from the file or
         ' set by the caller.
         UpdatePrinting(propPrinting)
-        ValidateXMLAttribute("Name", ImagingSharedSubs.GetCourt(prmNCIC))
-        ValidateXMLAttribute("NCIC", prmNCIC)
-        ValidateXMLAttribute("DBVer", prmDBVersion)
-        ValidateXMLAttribute("ConnectJIMS", prmConnectToJIMS)
-        ValidateXMLAttribute("DefaultPath", prmDefaultPath)
-        ValidateXMLAttribute("Microfilm", prmMicrofilmDate)
-        ValidateXMLAttribute("Printer", prmAddOn)
+        SetCountyAttribute("Name", ImagingSharedSubs.GetCourt(prmNCIC))
+        SetCountyAttribute("NCIC", prmNCIC)
+        SetCountyAttribute("DBVer", prmDBVersion)
+        SetCountyAttribute("ConnectJIMS", prmConnectToJIMS)
+        SetCountyAttribute("DefaultPath", prmDefaultPath)
+        SetCountyAttribute("Microfilm", prmMicrofilmDate)
+        SetCountyAttribute("Printer", prmAddOn)
         If Not prmSkipNonDBFiles Then
-            ValidateXMLAttribute("RepositoryPath", prmRepoPath)
+            SetCountyAttribute("RepositoryPath", prmRepoPath)
         End If
 
 
@@ -442,7 +442,7 @@ Friend Class ImgCfgXml
                 ' the next save.
                 propPrinting = GetXMLAttribute(ConfigNode, "Printing", True, "V")
             Catch ex As Exception
-                BackUpConfigFilePath()
+                BackUpConfigFile()
                 XmlDoc = New XmlDocument()
                 propXMLFileExists = False
             End Try

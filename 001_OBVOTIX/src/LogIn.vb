@@ -17,9 +17,9 @@ Module LogIn
 
                 ' The caller's variable gets the opened database, because it is passed ByRef.
                 AS400DB = New Connection.Database("OBVOTIX Imaging", True)
-                Dim l_LogOnOk As Boolean = AS400DB.Open(prmUserID.Trim, l_Password, SuppressMessage)
+                Dim l_DBOpened As Boolean = AS400DB.Open(prmUserID.Trim, l_Password, SuppressMessage)
 
-                If Not l_LogOnOk Then
+                If Not l_DBOpened Then
 
                     ' Only when the registry marks this as a local user is the login form offered,
                     ' and then only one retry is made.
@@ -31,14 +31,14 @@ Module LogIn
 
                         'show AS400DB login here
                         If Database.ShowLoginForm(prmUserID, l_Password, False) = Windows.Forms.DialogResult.OK Then
-                            l_LogOnOk = AS400DB.Open(prmUserID.Trim, l_Password, False)
+                            l_DBOpened = AS400DB.Open(prmUserID.Trim, l_Password, False)
                         End If
 
                     End If
 
                 End If
 
-                If l_LogOnOk Then
+                If l_DBOpened Then
                     ' With the licence check on, login fails unless a licence is found. Without
                     ' it, login succeeds, and configuration is refreshed only if imaging access is
                     ' available.

@@ -98,8 +98,8 @@ Namespace Connection
             Return CType(Item(prmColumn), Byte())
         End Function
 
-        Public Function GetIntegerAsDate(ByVal prmColumn As String, ByVal prmMask As String, ByVal prmFormat As String, ByVal prmFlag As Boolean) As String
-            Return DateTimeFunctions.GetIntegerAsDate(GetInteger(prmColumn), prmMask, prmFormat, prmFlag)
+        Public Function GetIntegerAsDate(ByVal prmColumn As String, ByVal prmMask As String, ByVal prmFormat As String, ByVal prmThrow As Boolean) As String
+            Return DateTimeFunctions.GetIntegerAsDate(GetInteger(prmColumn), prmMask, prmFormat, prmThrow)
         End Function
 
         Public Sub WriteXml(ByVal prmFileName As String)
