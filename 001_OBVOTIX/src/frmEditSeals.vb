@@ -52,7 +52,7 @@ Friend Class frmEditSeals
         Return bValid
     End Function
 
-    Private Sub btnOpenSigPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenSealPath.Click
+    Private Sub btnOpenSealPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenSealPath.Click
         Dim strLastFilePath As String = Me.txtSealPath.Text
         ' Clearing the path disables Save while the dialog is open. Cancelling the dialog restores
         ' the previous path but leaves the picture unchanged.
@@ -84,19 +84,19 @@ Friend Class frmEditSeals
         End If
         If Not String.IsNullOrEmpty(Me.txtSealPath.Text.Trim) Then
             Dim objFS As New System.IO.FileStream(Me.txtSealPath.Text, FileMode.OpenOrCreate, FileAccess.Read)
-            Dim arrSig(CInt(objFS.Length) - 1) As Byte
+            Dim arrSeal(CInt(objFS.Length) - 1) As Byte
 
-            objFS.Read(arrSig, 0, CInt(objFS.Length))
+            objFS.Read(arrSeal, 0, CInt(objFS.Length))
             objFS.Close()
             ' *ADD inserts a new row for the program code. *EDIT overwrites the description and
             ' image of the existing row.
             Select Case ViewMode
                 Case "*ADD"
-                    adoGENSEAL.Connect("INSERT INTO GALGEN.GENSEAL (PRGCOD,SEALDESC,SEALIMG) VALUES(?,?,?)", GALProgram, txtDescription.Text, arrSig)
+                    adoGENSEAL.Connect("INSERT INTO GALGEN.GENSEAL (PRGCOD,SEALDESC,SEALIMG) VALUES(?,?,?)", GALProgram, txtDescription.Text, arrSeal)
                 Case "*EDIT"
-                    adoGENSEAL.Connect("Update GALGEN.GENSEAL set SEALDESC = ?, SEALIMG = ? where PRGCOD= ?", txtDescription.Text, arrSig, GALProgram)
+                    adoGENSEAL.Connect("Update GALGEN.GENSEAL set SEALDESC = ?, SEALIMG = ? where PRGCOD= ?", txtDescription.Text, arrSeal, GALProgram)
             End Select
-            Array.Clear(arrSig, 0, arrSig.GetUpperBound(0))
+            Array.Clear(arrSeal, 0, arrSeal.GetUpperBound(0))
         Else
             ' With no new file chosen, only the description of an existing row is updated and the
             ' stored image is kept.
@@ -135,7 +135,7 @@ Friend Class frmEditSeals
             ViewMode = "*EDIT"
             adoGENSEAL.Read()
             Me.txtDescription.Text = adoGENSEAL.GetString("SEALDESC")
-            Dim Pic() As Byte = CType(adoGENSEAL.GetBytes("SEALIMG"), Byte())
+            Dim Pic() As Byte = adoGENSEAL.GetBytes("SEALIMG")
             Dim JITempFile As String
             ' Stored bytes are written to a numbered temp file and loaded from there. The new
             ' Bitmap copies the loaded image for display, and the temp file is then removed.

@@ -137,37 +137,37 @@ Friend Class frmFilingTypes
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Me.Cursor = Cursors.WaitCursor
-        Dim adoIMGFCSEC As IMGFCSEC = New IMGFCSEC()
+        Dim l_IMGFCSEC As IMGFCSEC = New IMGFCSEC()
 
         For intCount As Integer = grd.Rows.Fixed To grd.Rows.Count - 1
             ' Only changes are written: a new tick inserts, a removed tick deletes, and unchanged
             ' rows are never touched.
             If grd.CellCheckedBoolean(intCount, "SELECT") And grd.CellCheckedBoolean(intCount, "ORIGSELECT") = False Then
-                adoIMGFCSEC.Insert(grd.ItemInteger(intCount, "IMGFCID"), grd.ItemInteger(intCount, "EVTCOD"), propOwnerGrpID, propImagingGroup, propUserGroup)
+                l_IMGFCSEC.Insert(grd.ItemInteger(intCount, "IMGFCID"), grd.ItemInteger(intCount, "EVTCOD"), propOwnerGrpID, propImagingGroup, propUserGroup)
             End If
 
             If grd.CellCheckedBoolean(intCount, "ORIGSELECT") And grd.CellCheckedBoolean(intCount, "SELECT") = False Then
-                adoIMGFCSEC.Delete(grd.ItemInteger(intCount, "IMGFCID"), propOwnerGrpID, propImagingGroup, propUserGroup)
+                l_IMGFCSEC.Delete(grd.ItemInteger(intCount, "IMGFCID"), propOwnerGrpID, propImagingGroup, propUserGroup)
             End If
         Next
 
-        adoIMGFCSEC.Dispose()
+        l_IMGFCSEC.Dispose()
         Me.Cursor = Cursors.Default
         Me.Close()
     End Sub
 
-    Private Sub frmFormIDs_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub frmFilingTypes_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ScreenPos.CheckScreenPos(Me, False, True, True, True)
     End Sub
 
-    Private Sub frmFormIDs_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmFilingTypes_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The readers are created before LoadGrid uses them and are disposed in FormClosed.
         adoIMGFILECODES = New DataReader()
         adoIMGFCSEC = New DataReader()
         LoadGrid()
     End Sub
 
-    Private Sub frmFormIDs_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmFilingTypes_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         adoIMGFILECODES.Dispose()
         adoIMGFCSEC.Dispose()
         ScreenPos.SaveScreenPos(Me)

@@ -27,7 +27,7 @@ Friend Class frmPCJImport
     Private Sub LoadGrid()
         grd.RemoveNonFixedRows()
 
-        Dim cID As Int32
+        Dim PriorImgGrpID As Int32
         Dim sMsg As String
 
         StartSearch()
@@ -37,8 +37,8 @@ Friend Class frmPCJImport
         sMsg = "No record found."
         Do While adoIMGCASE.Read
 
-            If cID <> adoIMGCASE.GetInteger("IMGGRPID") Then
-                cID = adoIMGCASE.GetInteger("IMGGRPID")
+            If PriorImgGrpID <> adoIMGCASE.GetInteger("IMGGRPID") Then
+                PriorImgGrpID = adoIMGCASE.GetInteger("IMGGRPID")
 
                 sMsg = String.Empty
 
@@ -54,9 +54,9 @@ Friend Class frmPCJImport
 
                 grd.UnprotectCell(grd.Rows.Count - 1, "SELECT")
 
-                AddLitigant(cID, adoIMGCASE.GetShort("CASEYEAR"), adoIMGCASE.GetString("CASETYPE"), adoIMGCASE.GetInteger("CASESEQNUM"), adoIMGCASE.GetString("MISCNAME"))
+                AddLitigant(PriorImgGrpID, adoIMGCASE.GetShort("CASEYEAR"), adoIMGCASE.GetString("CASETYPE"), adoIMGCASE.GetInteger("CASESEQNUM"), adoIMGCASE.GetString("MISCNAME"))
             Else
-                AddLitigant(cID, adoIMGCASE.GetShort("CASEYEAR"), adoIMGCASE.GetString("CASETYPE"), adoIMGCASE.GetInteger("CASESEQNUM"), adoIMGCASE.GetString("MISCNAME"))
+                AddLitigant(PriorImgGrpID, adoIMGCASE.GetShort("CASEYEAR"), adoIMGCASE.GetString("CASETYPE"), adoIMGCASE.GetInteger("CASESEQNUM"), adoIMGCASE.GetString("MISCNAME"))
             End If
         Loop
 
@@ -69,7 +69,7 @@ Friend Class frmPCJImport
     Private Sub AddLitigant(ByVal prmImgGrpID As Integer, ByVal CaseYear As Int16, ByVal CaseType As String, ByVal CaseSequence As Int32, ByVal MiscName As String)
         grd.AddItem(ImagingSharedSubs.FormatLitigantName(adoIMGCASE.GetString("LITTYPE"), adoIMGCASE.GetInteger("LITNUM"), adoIMGCASE.GetString("LITNAME")), grd.Rows.Count, jmLitigantLevel, True, iml.Images("People"))
 
-        grd.ItemShort(grd.Rows.Count - 1, "GRIDLEVEL") = 1
+        grd.ItemShort(grd.Rows.Count - 1, "GRIDLEVEL") = jmLitigantLevel
         grd.ProtectCellRange(grd.Rows.Count - 1, "CASENUMBER", grd.Rows.Count - 1, "DATE")
         grd.UnprotectCell(grd.Rows.Count - 1, "SELECT")
 

@@ -77,7 +77,7 @@ Friend Class frmSystemConfig
 
             Try
 
-                Dim strJIMS As String = BooleanConversions.ConvertFromBoolean(CBool(chkConnectJIMS.Checked), "Y", "N")
+                Dim strJIMS As String = BooleanConversions.ConvertFromBoolean(chkConnectJIMS.Checked, "Y", "N")
                 Dim strDefaultPath As String = txtDefaultPath.Text.Trim()
                 Dim strRepositoryPath As String = txtRepositoryPath.Text.Trim()
 
@@ -92,7 +92,7 @@ Friend Class frmSystemConfig
                 End If
 
                 'update the db
-                ImageConfig.NCICCode = cboCourt.Value.ToString()
+                ImageConfig.NCICCode = cboCourt.Value
                 ImageConfig.ConnectToJIMS = strJIMS
                 ImageConfig.DefaultPath = strDefaultPath
 
@@ -149,7 +149,7 @@ Friend Class frmSystemConfig
 
     End Sub
 
-    Private Sub btnOpenRepository_Click(sender As System.Object, e As System.EventArgs) Handles btnOpenDefault.Click
+    Private Sub btnOpenDefault_Click(sender As System.Object, e As System.EventArgs) Handles btnOpenDefault.Click
 
         txtDefaultPath.Text = FolderFunctions.BrowseForFolder("C\", Me, "PCJIMS Imaging Repository Path")
         btnSave.Enabled = True

@@ -63,7 +63,7 @@ Friend Class frmUser
     End Sub
 
     Private Function ErrorInFields() As Boolean
-        Dim SelectedIsBoss As Integer = 0
+        Dim BossCount As Integer = 0
         ' Blank checks apply only to modified rows, but Office Heads are counted over every row.
         For i As Integer = grd.Rows.Fixed To grd.Rows.Count - 1 'unmodified and modified rows
             If Not String.IsNullOrEmpty(grd.ItemString(i, "MODIFIED")) Then
@@ -86,11 +86,11 @@ Friend Class frmUser
 
             If grd.CellCheckedYN(i, "BOSSFLG") = "Y" Then
                 ' GAL is not counted as an Office Head.
-                If grd.ItemString(i, "USRID").Trim() <> "GAL" Then SelectedIsBoss += 1
+                If grd.ItemString(i, "USRID").Trim() <> "GAL" Then BossCount += 1
             End If
         Next
 
-        If SelectedIsBoss > 1 Then
+        If BossCount > 1 Then
             ' This is a warning only. Answering Yes saves more than one Office Head.
             If MessageBox.Show("There is more than one user checkmarked as the Office Head." & vbNewLine & "Are you sure you want to save?", "Too many Office Heads", MessageBoxButtons.YesNo) = DialogResult.No Then ErrorInFields = True : Exit Function
         End If
@@ -132,8 +132,7 @@ Friend Class frmUser
     End Sub
 
     Private Sub mnuFileImport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFileImport.Click
-        Dim usergroup As New UsersGroups
-        Dim userID As String = usergroup.ImportUsers(CurrentUser)
+        Dim userID As String = New UsersGroups().ImportUsers(CurrentUser)
 
         ' An empty return means nothing was imported. Otherwise the grid is reloaded and the
         ' returned ID is selected.

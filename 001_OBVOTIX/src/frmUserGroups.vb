@@ -20,9 +20,9 @@ Friend Class frmUserGroups
     Private OrigCol As Integer
     Private CurrentUser As ImagingUser
     ''' <summary>
-    ''' These column indexes only hold once LoadUserRulesColumns has put the rule columns in the
-    ''' fary order. Rule columns start at 5, so column 5 holds rule ID 1, 6 holds 2, 7 holds 3, 8
-    ''' holds 4, 13 holds 23, 14 holds 15 and 15 holds 16. Changing fary or the designer columns
+    ''' These column indexes only hold once LoadUserRulesColumns has put the rule columns in
+    ''' RuleOrder. Rule columns start at 5, so column 5 holds rule ID 1, 6 holds 2, 7 holds 3, 8
+    ''' holds 4, 13 holds 23, 14 holds 15 and 15 holds 16. Changing RuleOrder or the designer columns
     ''' shifts all of these.
     ''' </summary>
     Const jmAdminCol As Short = 5
@@ -38,20 +38,20 @@ Friend Class frmUserGroups
 #Region "Private Methods"
 
     ''' <summary>
-    ''' Appends one checkbox column per IMGRUL row, then moves the columns into the fixed fary order
+    ''' Appends one checkbox column per IMGRUL row, then moves the columns into the fixed RuleOrder
     ''' so the column constants line up.
     ''' </summary>
     Private Sub LoadUserRulesColumns()
 
         Dim X As Integer
-        Dim V As Integer
-        Dim fary As Short()
+        Dim RuleID As Integer
+        Dim RuleOrder As Short()
         Dim RidCol As Integer
         Dim SwapCol As Integer
         Dim FindCol As Integer
 
         ' Rule IDs in the order their columns must appear, starting at column 5.
-        fary = New Short() {1, 2, 3, 4, 5, 6, 8, 14, 23, 15, 16, 17, 9, 10, 11, 12, 13, 19, 22, 24, 18, 20, 21}
+        RuleOrder = New Short() {1, 2, 3, 4, 5, 6, 8, 14, 23, 15, 16, 17, 9, 10, 11, 12, 13, 19, 22, 24, 18, 20, 21}
 
         Try
 
@@ -75,16 +75,16 @@ Friend Class frmUserGroups
 
             'Check to see if the headers are in Rule ID order.  If they are not then
             'rearrange the columns to be in rule ID order.
-            For X = 0 To fary.GetUpperBound(0) - 1
-                V = fary(X)
+            For X = 0 To RuleOrder.GetUpperBound(0) - 1
+                RuleID = RuleOrder(X)
                 ' For X = 0 this gives column 5, the first rule column. The loop stops one short
-                ' of the last fary entry. With exactly 23 rule columns, that last one is left in
+                ' of the last RuleOrder entry. With exactly 23 rule columns, that last one is left in
                 ' the final slot once the others are placed.
                 RidCol = 4 + (X + 1)
                 ' Column names are RULIDs, so they must convert to Integer.
-                If CType(grd.Cols(RidCol).Name, Integer) <> V Then
+                If CType(grd.Cols(RidCol).Name, Integer) <> RuleID Then
                     For FindCol = 5 To grd.Cols.Count - 1
-                        If CType(grd.Cols(FindCol).Name, Integer) = V Then
+                        If CType(grd.Cols(FindCol).Name, Integer) = RuleID Then
                             SwapCol = FindCol
                             Exit For
                         End If
@@ -267,11 +267,11 @@ Friend Class frmUserGroups
 
                 'See if one of the rule check boxes is checked
                 Dim WasAChecked As Boolean = False
-                Dim colcount As Integer
+                Dim Col As Integer
                 ' OrigCol is the last designer column, so this scan also covers every rule column
                 ' after it.
-                For colcount = OrigCol To grd.Cols.Count - 1
-                    If grd.GetCellCheck(CurrentRow, colcount) = CheckEnum.Checked Then
+                For Col = OrigCol To grd.Cols.Count - 1
+                    If grd.GetCellCheck(CurrentRow, Col) = CheckEnum.Checked Then
                         WasAChecked = True
                         Exit For
                     End If
@@ -298,11 +298,11 @@ Friend Class frmUserGroups
             ' the same session.
             chkUsrGrpID = grd.ItemString(CurrentRow, "USRGRPID")
             chkGrpID = grd.ItemString(CurrentRow, "GRPID")
-            Dim dupcount As Integer
-            For dupcount = grd.Rows.Fixed To grd.Rows.Count - 2
-                If CurrentRow <> dupcount Then
-                    If chkUsrGrpID = grd.ItemString(dupcount, "USRGRPID") AndAlso chkGrpID = grd.ItemString(dupcount, "GRPID") Then
-                        grd.DisplayErrorMessage(dupcount, grd.Cols("USRGRPID").Index, "Duplicate user group name", "Error", True)
+            Dim OtherRow As Integer
+            For OtherRow = grd.Rows.Fixed To grd.Rows.Count - 2
+                If CurrentRow <> OtherRow Then
+                    If chkUsrGrpID = grd.ItemString(OtherRow, "USRGRPID") AndAlso chkGrpID = grd.ItemString(OtherRow, "GRPID") Then
+                        grd.DisplayErrorMessage(OtherRow, grd.Cols("USRGRPID").Index, "Duplicate user group name", "Error", True)
                         Return True
                     End If
                 End If
@@ -322,9 +322,9 @@ Friend Class frmUserGroups
         If Row >= grd.Rows.Fixed Then
             mnuPopUpFilingType.Enabled = False
 
-            Dim EfileCheck As String = grd.CellCheckedYN(Row, grd.Cols.Count - 1)
-            Dim AnnotCheck As String = grd.CellCheckedYN(Row, grd.Cols.Count - 3)
-            Dim DocQToCheck As String = grd.CellCheckedYN(Row, grd.Cols.Count - 2)
+            Dim SealedCheck As String = grd.CellCheckedYN(Row, grd.Cols.Count - 1)
+            Dim ImpoundedCheck As String = grd.CellCheckedYN(Row, grd.Cols.Count - 3)
+            Dim ConfidentialCheck As String = grd.CellCheckedYN(Row, grd.Cols.Count - 2)
             'If the current user's group is a circuit clerk
             'you cannot allow overrides on the clerk groups.
             If CurrentUser.IsClerkGroup Then
@@ -332,17 +332,17 @@ Friend Class frmUserGroups
                     Case "ADMINISTRATOR", "VIEW ONLY", "JUDGE"
                         If grd.ItemString(Row, "GRPID") <> "CIRCUIT CLERK" Then
                             mnuPopUpFilingType.Enabled =
-                                (EfileCheck = "N") Or
-                                (AnnotCheck = "N") Or
-                                (DocQToCheck = "N")
+                                (SealedCheck = "N") Or
+                                (ImpoundedCheck = "N") Or
+                                (ConfidentialCheck = "N")
                         Else
                             mnuPopUpFilingType.Enabled = False
                         End If
                     Case Else
                         mnuPopUpFilingType.Enabled =
-                            (EfileCheck = "N") Or
-                            (AnnotCheck = "N") Or
-                            (DocQToCheck = "N")
+                            (SealedCheck = "N") Or
+                            (ImpoundedCheck = "N") Or
+                            (ConfidentialCheck = "N")
                 End Select
             End If
         End If
@@ -381,7 +381,7 @@ Friend Class frmUserGroups
         frmFilingTypeOverRide.ImagingGroup = grd.ItemString(grd.Row, "GRPID")
         frmFilingTypeOverRide.UserGroup = grd.ItemString(grd.Row, "USRGRPID")
         ' The last, second-to-last and third-to-last rule columns are passed as Y/N flags.
-        frmFilingTypeOverRide.ShowSealed = CType(grd.CellCheckedYN(grd.Row, grd.Cols.Count - 1), String)
+        frmFilingTypeOverRide.ShowSealed = grd.CellCheckedYN(grd.Row, grd.Cols.Count - 1)
         frmFilingTypeOverRide.ShowConfidential = grd.CellCheckedYN(grd.Row, grd.Cols.Count - 2)
         frmFilingTypeOverRide.ShowImpounded = grd.CellCheckedYN(grd.Row, grd.Cols.Count - 3)
         frmFilingTypeOverRide.ShowDialog()
