@@ -5,8 +5,8 @@ Namespace C1.Win.C1Sizer
         Inherits System.ComponentModel.Component
         Implements System.ComponentModel.ISupportInitialize
 
-        Private l_Size As Size
-        Private l_Controls As New List(Of Tuple(Of Control, Rectangle, Single))
+        Private BaseSize As Size
+        Private BaseBounds As New List(Of Tuple(Of Control, Rectangle, Single))
 
         Public Property ResizeFonts As Boolean = True
 
@@ -26,26 +26,26 @@ Namespace C1.Win.C1Sizer
 
         ''' <summary>Takes the form's size and its controls' bounds and font sizes as the base.</summary>
         Private Sub Form_Load(sender As Object, e As EventArgs)
-            l_Size = CType(sender, Form).ClientSize
-            l_Controls.Clear()
+            BaseSize = CType(sender, Form).ClientSize
+            BaseBounds.Clear()
             AddControls(CType(sender, Control))
         End Sub
 
         ''' <summary>Parents come before their children; only designer containers are entered.</summary>
         Private Sub AddControls(ByVal prmParent As Control)
             For Each l_Control As Control In prmParent.Controls
-                If l_Control.Dock = DockStyle.None Then l_Controls.Add(Tuple.Create(l_Control, l_Control.Bounds, l_Control.Font.Size))
+                If l_Control.Dock = DockStyle.None Then BaseBounds.Add(Tuple.Create(l_Control, l_Control.Bounds, l_Control.Font.Size))
                 If TypeOf l_Control Is GroupBox OrElse TypeOf l_Control Is Panel OrElse TypeOf l_Control Is TabControl Then AddControls(l_Control)
             Next
         End Sub
 
         Private Sub Form_Resize(sender As Object, e As EventArgs)
             Dim l_Form As Form = sender
-            If l_Size.Width = 0 OrElse l_Size.Height = 0 OrElse l_Form.WindowState = FormWindowState.Minimized Then Return
-            Dim l_X As Double = l_Form.ClientSize.Width / l_Size.Width
-            Dim l_Y As Double = l_Form.ClientSize.Height / l_Size.Height
+            If BaseSize.Width = 0 OrElse BaseSize.Height = 0 OrElse l_Form.WindowState = FormWindowState.Minimized Then Return
+            Dim l_X As Double = l_Form.ClientSize.Width / BaseSize.Width
+            Dim l_Y As Double = l_Form.ClientSize.Height / BaseSize.Height
 
-            For Each l_Item In l_Controls
+            For Each l_Item In BaseBounds
                 Dim l_Bounds As Rectangle = l_Item.Item2
                 l_Item.Item1.SetBounds(CInt(l_Bounds.X * l_X), CInt(l_Bounds.Y * l_Y), CInt(l_Bounds.Width * l_X), CInt(l_Bounds.Height * l_Y))
                 If ResizeFonts Then l_Item.Item1.Font = New Font(l_Item.Item1.Font.FontFamily, CSng(l_Item.Item3 * Math.Min(l_X, l_Y)), l_Item.Item1.Font.Style)

@@ -7,10 +7,10 @@
 Public Class OBVOTIXComboBox
     Inherits ComboBox
 
-    Private l_Columns As New List(Of KeyValuePair(Of String, Integer))
-    Private l_GridXML As String
-    Private l_RecordSource As String
-    Private l_Setting As Boolean
+    Private GridColumns As New List(Of KeyValuePair(Of String, Integer))
+    Private propGridXML As String
+    Private propRecordSource As String
+    Private SettingValue As Boolean
 
     Public Property DisplayField As String = "0"
     ''' <summary>Most rows a query loads; 0 loads all.</summary>
@@ -36,25 +36,25 @@ Public Class OBVOTIXComboBox
 
     Public Property GridXML As String
         Get
-            Return l_GridXML
+            Return propGridXML
         End Get
         Set(value As String)
-            l_GridXML = value
-            l_Columns.Clear()
+            propGridXML = value
+            GridColumns.Clear()
             If String.IsNullOrEmpty(value) Then Return
             For Each l_Column In XElement.Parse(value).Elements("Column")
-                l_Columns.Add(New KeyValuePair(Of String, Integer)(l_Column.@Name, CInt(If(l_Column.@Width, "100"))))
+                GridColumns.Add(New KeyValuePair(Of String, Integer)(l_Column.@Name, CInt(If(l_Column.@Width, "100"))))
             Next
-            DropDownWidth = Math.Max(DropDownWidth, l_Columns.Sum(Function(c) c.Value))
+            DropDownWidth = Math.Max(DropDownWidth, GridColumns.Sum(Function(c) c.Value))
         End Set
     End Property
 
     Public Property RecordSource As String
         Get
-            Return l_RecordSource
+            Return propRecordSource
         End Get
         Set(value As String)
-            l_RecordSource = value
+            propRecordSource = value
             LoadFromRecordSource(value, True)
         End Set
     End Property
@@ -67,7 +67,7 @@ Public Class OBVOTIXComboBox
         If prmClear Then Items.Clear()
         l_Reader.Connect(prmSQL)
         Do While (MaxRecords <= 0 OrElse l_Count < MaxRecords) AndAlso l_Reader.Read
-            Items.Add(NewRow(l_Columns.Select(Function(c) Convert.ToString(l_Reader(c.Key)).Trim).ToArray))
+            Items.Add(NewRow(GridColumns.Select(Function(c) Convert.ToString(l_Reader(c.Key)).Trim).ToArray))
             l_Count += 1
         Loop
         l_Reader.Close()
@@ -79,7 +79,7 @@ Public Class OBVOTIXComboBox
     End Sub
 
     Private Function NewRow(ByVal prmValues() As String) As ComboRow
-        Dim l_Index As Integer = l_Columns.FindIndex(Function(c) c.Key = DisplayField)
+        Dim l_Index As Integer = GridColumns.FindIndex(Function(c) c.Key = DisplayField)
         If IsNumeric(DisplayField) Then l_Index = CInt(DisplayField)
         Return New ComboRow With {.Values = prmValues, .Display = prmValues(If(l_Index >= 0 AndAlso l_Index < prmValues.Length, l_Index, 0))}
     End Function
@@ -92,10 +92,10 @@ Public Class OBVOTIXComboBox
             Return CType(Items(l_Index), ComboRow).Values(0)
         End Get
         Set(value As String)
-            l_Setting = True
+            SettingValue = True
             SelectedItem = Items.Cast(Of ComboRow).FirstOrDefault(Function(r) r.Values(0) = Trim(value))
             If SelectedIndex < 0 Then Text = value
-            l_Setting = False
+            SettingValue = False
         End Set
     End Property
 
@@ -105,7 +105,7 @@ Public Class OBVOTIXComboBox
 
     Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
         MyBase.OnSelectedIndexChanged(e)
-        If Not l_Setting AndAlso SelectedIndex >= 0 Then RaiseEvent SelectionChanged(Me, e)
+        If Not SettingValue AndAlso SelectedIndex >= 0 Then RaiseEvent SelectionChanged(Me, e)
     End Sub
 
     ''' <summary>Drops the list down once MinCharsToActivate characters are typed, keeping the typed text.</summary>
@@ -127,7 +127,7 @@ Public Class OBVOTIXComboBox
             Dim l_Row As ComboRow = Items(e.Index)
             Dim l_Bounds As Rectangle = e.Bounds
             For i As Integer = 0 To l_Row.Values.Length - 1
-                If l_Row.Values.Length > 1 AndAlso i < l_Columns.Count Then l_Bounds.Width = l_Columns(i).Value
+                If l_Row.Values.Length > 1 AndAlso i < GridColumns.Count Then l_Bounds.Width = GridColumns(i).Value
                 TextRenderer.DrawText(e.Graphics, l_Row.Values(i), e.Font, l_Bounds, e.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis)
                 l_Bounds.X += l_Bounds.Width
             Next

@@ -2,7 +2,7 @@
 Public Class OBVOTIXDatePicker
     Inherits DateTimePicker
 
-    Private l_HasDate As Boolean
+    Private HasDate As Boolean
 
     Public Sub New()
         Format = DateTimePickerFormat.Custom
@@ -22,13 +22,13 @@ Public Class OBVOTIXDatePicker
     ''' <summary>The date as yyyyMMdd, 0 when no date is set.</summary>
     Public ReadOnly Property ValueAsInteger As Integer
         Get
-            If Not l_HasDate Then Return 0
+            If Not HasDate Then Return 0
             Return MyBase.Value.Year * 10000 + MyBase.Value.Month * 100 + MyBase.Value.Day
         End Get
     End Property
 
     Private Sub ShowDate()
-        l_HasDate = True
+        HasDate = True
         CustomFormat = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
         Invalidate()
     End Sub
@@ -40,6 +40,6 @@ Public Class OBVOTIXDatePicker
 
     ''' <summary>Opening the calendar sets the date it shows, as it ticks a picker's check box.</summary>
     Private Sub OBVOTIXDatePicker_DropDown(sender As Object, e As EventArgs) Handles Me.DropDown
-        If Not l_HasDate Then OnValueChanged(e)
+        If Not HasDate Then OnValueChanged(e)
     End Sub
 End Class
