@@ -361,50 +361,49 @@ Partial Friend Class ImgPDF : Implements IDisposable
         sig_pdfDoc.Load(propDocPath)
 
         Dim pcount As Integer
-        Dim searchresults1 As O2S.Components.PDFView4NET.Text.PDFPageSearchTextResultCollection
-        Dim LitListGap As O2S.Components.PDFView4NET.Text.PDFPageSearchTextResultCollection
+        Dim JudgeResults As O2S.Components.PDFView4NET.Text.PDFPageSearchTextResultCollection
+        Dim SignatureLines As O2S.Components.PDFView4NET.Text.PDFPageSearchTextResultCollection
 
         Dim oSearchResults As PDFSearchResults
         Dim FoundLocation As PDFSearchResults
         Dim tc As New O2S.Components.PDFView4NET.PDFPageView
         tc.GraphicEngine = O2S.Components.PDFView4NET.PDFGraphicEngine.GDIPlus
         tc.Document = sig_pdfDoc
-        searchresults1 = tc.SearchText("JUDGE",
+        JudgeResults = tc.SearchText("JUDGE",
             O2S.Components.PDFView4NET.Text.PDFHighlightSearchResultsMode.None)
         Dim X As Integer
-        Dim Y1, Y2 As Double
+        Dim Y2 As Double
         Dim YChange As Double
         Dim PageNo As Integer
-        Dim LListOfX As Collection
+        Dim JudgeLocations As Collection
 
-        If searchresults1.Count > 0 Then
+        If JudgeResults.Count > 0 Then
             ' Only the first page of JUDGE results is collected.
-            If searchresults1(0).SearchTextResults.Count > 0 Then
+            If JudgeResults(0).SearchTextResults.Count > 0 Then
 
-                LListOfX = New Microsoft.VisualBasic.Collection
-                For pcount = 0 To searchresults1(0).SearchTextResults.Count - 1
-                    oSearchResults = New PDFSearchResults(searchresults1(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Left,
-                        searchresults1(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Top,
-                        searchresults1(0).PageNumber)
-                    LListOfX.Add(oSearchResults)
+                JudgeLocations = New Microsoft.VisualBasic.Collection
+                For pcount = 0 To JudgeResults(0).SearchTextResults.Count - 1
+                    oSearchResults = New PDFSearchResults(JudgeResults(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Left,
+                        JudgeResults(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Top,
+                        JudgeResults(0).PageNumber)
+                    JudgeLocations.Add(oSearchResults)
                 Next pcount
 
                 'find the signature line by searching for 15 under scores..adobe doesn't paint an empty box so you need to use under scores
-                LitListGap = tc.SearchText("_______________",
+                SignatureLines = tc.SearchText("_______________",
                     O2S.Components.PDFView4NET.Text.PDFHighlightSearchResultsMode.None)
-                If LitListGap.Count > 0 Then
-                    If LitListGap(0).SearchTextResults.Count > 0 Then
-                        For X = 1 To LListOfX.Count
-                            oSearchResults = CType(LListOfX.Item(X), PDFSearchResults)
-                            Y1 = oSearchResults.X
+                If SignatureLines.Count > 0 Then
+                    If SignatureLines(0).SearchTextResults.Count > 0 Then
+                        For X = 1 To JudgeLocations.Count
+                            oSearchResults = CType(JudgeLocations.Item(X), PDFSearchResults)
                             Y2 = oSearchResults.Y
                             PageNo = oSearchResults.PageNo
-                            For pcount = 0 To LitListGap(0).SearchTextResults.Count - 1
-                                ' Only LitListGap(0), the first page of underscore results, is
+                            For pcount = 0 To SignatureLines(0).SearchTextResults.Count - 1
+                                ' Only SignatureLines(0), the first page of underscore results, is
                                 ' compared, so a JUDGE on any other page never matches.
-                                If PageNo = LitListGap(0).PageNumber Then
-                                    oSearchResults.X = LitListGap(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Left
-                                    oSearchResults.Y = LitListGap(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Top
+                                If PageNo = SignatureLines(0).PageNumber Then
+                                    oSearchResults.X = SignatureLines(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Left
+                                    oSearchResults.Y = SignatureLines(0).SearchTextResults(pcount).TextRuns(0).DisplayBounds.Top
                                     YChange = Y2 - oSearchResults.Y
                                     'if the the difference in y is less than 10 these lines are on the same page and the same line.
                                     If YChange > 0 And YChange < 10 Then
@@ -475,10 +474,9 @@ Partial Friend Class ImgPDF : Implements IDisposable
     End Sub
 
     Public Sub AnalyzePDFForPrinting()
-        Dim iI, ocount, pcount, icount As Integer
+        Dim iI, ocount, ObjectTotal As Integer
 
-        pcount = 0
-        icount = 0
+        ObjectTotal = 0
         ' PDFFileSize is in bytes, so any file over 1024 bytes, or with more than 10 pages, is
         ' scanned.
         If (pdfDoc.Pages.Count > 10 Or PDFFileSize > 1024) Then
@@ -496,20 +494,19 @@ Partial Friend Class ImgPDF : Implements IDisposable
                 ' Page objects are counted only on pages that hold images. One page over 1000
                 ' objects, or a running total over 1000, sets PrintToPDFReader.
                 If iI > 0 Then
-                    pcount = pcount + iI
                     ocount = ipage.ExtractPageObjects.Count
-                    icount = icount + ocount
+                    ObjectTotal = ObjectTotal + ocount
                     If ocount > 1000 Then
                         propPrintToPDFReader = True
                         Exit Sub
                     End If
                 End If
-                If icount > 1000 Then
+                If ObjectTotal > 1000 Then
                     Exit For
                 End If
             Next i
 
-            If icount > 1000 Then
+            If ObjectTotal > 1000 Then
                 propPrintToPDFReader = True
             End If
         End If
@@ -625,9 +622,9 @@ Partial Friend Class ImgPDF : Implements IDisposable
         If Not String.IsNullOrEmpty(StampID) And StampID <> "0" Then
             StampTxt = "E-FILED"
             If StampSource = "JUDICI" And SourceID = "efiling" Then
-                StampIDet = "Judici.com ID #" & StampID.ToString
+                StampIDet = "Judici.com ID #" & StampID
             Else
-                StampIDet = StampSource & " ID #" & StampID.ToString
+                StampIDet = StampSource & " ID #" & StampID
             End If
         End If
         Dim c As New IMGARYSFT
@@ -724,7 +721,7 @@ Partial Friend Class ImgPDF : Implements IDisposable
                     RotatedPageFound = Not (page.Rotation = PDF4NET.PDFPageRotation.None)
                 End If
 
-                If prmTypeOfCopy > 0 Then
+                If prmTypeOfCopy > enumStampType.jmNone Then
                     CopyStampIt(prmTypeOfCopy, page)
                 End If
 
@@ -1030,7 +1027,7 @@ Partial Friend Class ImgPDF : Implements IDisposable
                               ByVal prmDeliveryMethod As String) As String
 
         Dim iVerticalVal As Single
-        Dim tmpEx, tmpDesc, tmpLoc As String
+        Dim tmpEx, tmpLoc As String
 
         ' FreeFile only supplies a number for the file name; no file is opened with it.
         Dim FreeFileNum As Integer = FreeFile()
@@ -1045,13 +1042,11 @@ Partial Friend Class ImgPDF : Implements IDisposable
         tmpEx = prmParty & "'S EXHIBIT #" & prmExhibitNum
 
 
-        tmpDesc = prmDescription
-
         tmpLoc = prmDeliveryMethod & " " & Location
 
         OutputPage.Canvas.DrawText(tmpEx, oFont, oBrush, LeftMargin, iVerticalVal, 0.0, PDF4NET.Graphics.PDFTextAlign.TopLeft)
         iVerticalVal = iVerticalVal + LineSpace
-        OutputPage.Canvas.DrawText(tmpDesc, oFont, oBrush, LeftMargin, iVerticalVal, 0.0, PDF4NET.Graphics.PDFTextAlign.TopLeft)
+        OutputPage.Canvas.DrawText(prmDescription, oFont, oBrush, LeftMargin, iVerticalVal, 0.0, PDF4NET.Graphics.PDFTextAlign.TopLeft)
 
         If Not String.IsNullOrEmpty(tmpLoc.Trim) Then
             iVerticalVal = iVerticalVal + LineSpace
@@ -1076,8 +1071,6 @@ Partial Friend Class ImgPDF : Implements IDisposable
         Dim tmpFilePath As String
 
         Dim TotalPages As Integer = prmTotalCLR + prmTotalSecuredCLR + prmTotalSealedCLR + prmTotalConfidentialCLR
-
-        Dim FreeFileNum As Integer = FreeFile()
 
         Dim oBrush As New PDF4NET.Graphics.PDFBrush(New PDF4NET.Graphics.PDFRgbColor(System.Drawing.Color.Black))
         Dim oFont As New PDF4NET.Graphics.Fonts.PDFFont(PDF4NET.Graphics.Fonts.PDFFontFace.Courier, 12)
@@ -1202,10 +1195,10 @@ Partial Friend Class ImgPDF : Implements IDisposable
 
     ''' <summary>
     ''' Writes a copy with "_1" added before the extension, next to the original; for example,
-    ''' filing.pdf becomes filing_1.pdf. On success it opens the copy and points DocPath at it. An
-    ''' exception from the extraction itself is not caught here.
+    ''' filing.pdf becomes filing_1.pdf. On success it opens the copy and points DocPath at it; a
+    ''' failed extraction returns False.
     ''' </summary>
-    Private Function TryDebanu(ByVal prmDocPath As String) As Boolean
+    Private Function TryDebenu(ByVal prmDocPath As String) As Boolean
         Dim bReturn As Boolean = False
         Dim strFileName As String
         Dim strOutput As String
@@ -1256,7 +1249,7 @@ Partial Friend Class ImgPDF : Implements IDisposable
         Catch ex As System.Exception
             'Here we fix issue on CaseID 3143135
             If ex.Message.ToLower = "cannot load pdf file." And prmExternalFile Then
-                If Not TryDebanu(prmDocPath) Then MsgBox(ex.Message, MsgBoxStyle.OkOnly) : Throw
+                If Not TryDebenu(prmDocPath) Then MsgBox(ex.Message, MsgBoxStyle.OkOnly) : Throw
             Else
                 MsgBox(ex.Message, MsgBoxStyle.OkOnly)
                 Throw
