@@ -8,7 +8,7 @@ if ! dpkg -s $PACKAGES >/dev/null 2>&1; then
   apt-get update -q
   DEBIAN_FRONTEND=noninteractive apt-get install -y -q $PACKAGES
 fi
-bash 001_OBVOTIX/db/setup.sh
+bash OBVOTIX/db/setup.sh
 dotnet build tests/Tests.vbproj -nologo -v q
 export MONO_IOMAP=all
 RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)
