@@ -7,12 +7,12 @@ Module ImagingStorageSubs
     ''' The temp folder depends on the group ID and prmAsControl. The result is the path DecryptDoc
     ''' returns.
     ''' </summary>
-    Public Function GetFileFromRespository(ByVal prmDocPath As String, Optional prmEncryptedFile As Boolean = True, Optional prmImgGrpID As Integer = 0, Optional prmAsControl As Boolean = False) As String
+    Public Function GetFileFromRepository(ByVal prmDocPath As String, Optional prmEncryptedFile As Boolean = True, Optional prmImgGrpID As Integer = 0, Optional prmAsControl As Boolean = False) As String
 
         Dim ImageStor As New ImageStorage
         ImageStor.TempLocation = FileHandling.GetTempLocation(prmImgGrpID, prmAsControl)
 
-        GetFileFromRespository = ImageStor.DecryptDoc(prmDocPath, prmEncryptedFile)
+        GetFileFromRepository = ImageStor.DecryptDoc(prmDocPath, prmEncryptedFile)
         ImageStor.Dispose()
 
     End Function

@@ -58,7 +58,7 @@ Public Class frmImageViewer
 
         Dim l_Doc As New IMGDOC(CInt(tvwDocuments.SelectedNode.Tag))
         Dim l_Encrypted As Boolean = (l_Doc.Encrypted = "Y")
-        Dim l_File As String = ImagingStorageSubs.GetFileFromRespository(ImagingStorageSubs.GetDocumentLocation(l_Doc.DocID, CaseYear, CaseType, CaseSequence, GroupID), l_Encrypted, ImgGrpID)
+        Dim l_File As String = ImagingStorageSubs.GetFileFromRepository(ImagingStorageSubs.GetDocumentLocation(l_Doc.DocID, CaseYear, CaseType, CaseSequence, GroupID), l_Encrypted, ImgGrpID)
         ' An encrypted document has already been reported as not readable.
         If Not l_Encrypted Then ImagingFunctions.OpenDocument(l_File, l_Doc.DocDesc)
         l_Doc.Dispose()

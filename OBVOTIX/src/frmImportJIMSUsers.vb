@@ -34,9 +34,9 @@ Friend Class frmImportJIMSUsers
 
         Try
             Dim l_UserID As String = grd.ItemString(grd.Row, "USRID")
-            Dim ob As New IMGUSR
-            ob.Insert(l_UserID, CurrentUser.GroupID, GlobalConstants.jmViewOnlyGroup, grd.ItemString(grd.Row, "USRNAME"), "Y", "N")
-            ob.Dispose()
+            Dim l_IMGUSR As New IMGUSR
+            l_IMGUSR.Insert(l_UserID, CurrentUser.GroupID, GlobalConstants.jmViewOnlyGroup, grd.ItemString(grd.Row, "USRNAME"), "Y", "N")
+            l_IMGUSR.Dispose()
             Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Added, l_UserID, 0, 0, "", 0, "", 0, 0)
 
             ReturnUserID = l_UserID

@@ -4,7 +4,7 @@ Imports OBVOTIX.Imaging
 Friend Class frmSystemConfig
     Private ImageConfig As IMGCFG
     Private CurrentUser As ImagingUser
-    Private XMLStuff As ImgCfgXml
+    Private LocalConfig As ImgCfgXml
 
 
 #Region "Screen functions"
@@ -233,7 +233,7 @@ Friend Class frmSystemConfig
 
             LoadCombo()
             ImageConfig = New IMGCFG
-            XMLStuff = New ImgCfgXml
+            LocalConfig = New ImgCfgXml
 
             lblDBVER.Text = ImageConfig.DBVersion.ToString()
 
@@ -243,7 +243,7 @@ Friend Class frmSystemConfig
             ' Keeps the loaded default path so ErrorInFields can tell whether it changed.
             txtDefaultPath.Tag = txtDefaultPath.Text
 
-            txtRepositoryPath.Text = XMLStuff.GetCountyConfigValue("RepositoryPath")
+            txtRepositoryPath.Text = LocalConfig.GetCountyConfigValue("RepositoryPath")
 
             ' With no per-computer path in the local configuration, the default path is shown
             ' instead.
@@ -259,7 +259,7 @@ Friend Class frmSystemConfig
                 chkEAppeal.Enabled = False
             End If
 
-            optPrint_0.GroupValue = XMLStuff.Printing
+            optPrint_0.GroupValue = LocalConfig.Printing
 
             ' Filling the fields above fires the change handlers, which turn Save on. Turning it
             ' off here makes the form open with no unsaved changes.
@@ -289,9 +289,9 @@ Friend Class frmSystemConfig
             ImageConfig = Nothing
         End If
 
-        If XMLStuff IsNot Nothing Then
-            XMLStuff.Dispose()
-            XMLStuff = Nothing
+        If LocalConfig IsNot Nothing Then
+            LocalConfig.Dispose()
+            LocalConfig = Nothing
         End If
 
         CurrentUser = Nothing

@@ -177,11 +177,11 @@ Friend Class frmUser
                 End If
 
                 If Not String.IsNullOrEmpty(grd.ItemString(GridRow, "MODIFIED")) Then
-                    Using ob As New IMGUSR
+                    Using l_IMGUSR As New IMGUSR
 
                         Select Case grd.ItemString(GridRow, "MODIFIED") 'action
                             Case jmModifiedRow
-                                ob.Update(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
+                                l_IMGUSR.Update(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
                                     grd.CellCheckedYN(GridRow, grd.Cols("ACTIVEFLAG").Index), grd.CellCheckedYN(GridRow, grd.Cols("BOSSFLG").Index))
 
                                 ' Keeps the in-memory session user in step when editing your own row.
@@ -194,12 +194,12 @@ Friend Class frmUser
 
                                 Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Modified, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
                             Case jmNewRow
-                                ob.Insert(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
+                                l_IMGUSR.Insert(grd.ItemString(GridRow, "USRID"), GroupID, grd.ItemString(GridRow, "USRGRPID"), grd.ItemString(GridRow, "USRNAME"), _
                                     grd.CellCheckedYN(GridRow, grd.Cols("ACTIVEFLAG").Index), grd.CellCheckedYN(GridRow, grd.Cols("BOSSFLG").Index))
 
                                 Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Added, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
                             Case jmDeleteRow
-                                ob.Delete(grd.ItemString(GridRow, "USRID"))
+                                l_IMGUSR.Delete(grd.ItemString(GridRow, "USRID"))
 
                                 Call ImagingLogEvents.ReportLogEvent(CurrentUser.GroupID, CurrentUser.UserID, ImagingLogEvents.LogEvents.User_Deleted, grd.ItemString(GridRow, "USRID"), 0, 0, "", 0, "", 0, 0)
                         End Select
